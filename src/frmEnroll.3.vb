@@ -74,6 +74,8 @@ Partial Public Class frmEnroll
             Me.Parent = parent
             Me.Visible = True
             Me.Dock = System.Windows.Forms.DockStyle.Fill
+            ' A DockPanel parent keeps its own empty document area in front of the editor otherwise.
+            Me.BringToFront()
             bRet = True
         Catch ex As Exception
             sErr = ex.Message

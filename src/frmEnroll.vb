@@ -108,15 +108,6 @@ Partial Public Class frmEnroll
     Private m_picFp2Rect As Rectangle
 
     ''' <summary>
-    ''' With no explicit values, UM_Add is 0 and UM_Edit is 1. An unassigned m_uiModeCurrent
-    ''' therefore reads as UM_Add.
-    ''' </summary>
-    Private Enum UI_MODES
-        UM_Add
-        UM_Edit
-    End Enum
-
-    ''' <summary>
     ''' These events are Private but implement the interface events, so outside code can attach
     ''' handlers only through an IUserDockInterface reference.
     ''' </summary>

@@ -254,7 +254,6 @@ Module modGuard
         Dim serr2 As String = ""
         Dim id = WindowsIdentity.GetCurrent
         Dim ComputerAndUser = My.Computer.Name & "- " & id.Name
-        Dim MachineAndUser = DeviceManagement.GetDeviceId & "_" & id.User.Value
         Try
             ' The last argument is filled with the reader name, which is why it is copied into
             ' g_sClientReaderName.
@@ -754,7 +753,8 @@ Module modGuard
             ' Any restored pane means the user's layout wins over the startup page.
             loadFirstScreen = False
         Next
-        g_frmMDIHost.DockPanel1.AllowEndUserDocking = Not LoggedInUser.IsLayoutLocked
+        ' DockPanelSuite refuses end-user docking under Mono, so there it stays off.
+        g_frmMDIHost.DockPanel1.AllowEndUserDocking = Not LoggedInUser.IsLayoutLocked AndAlso Not Win32Helper.IsRunningOnMono
 
         If Not g_frmMDIHost.Visible Then g_frmMDIHost.Show()
         g_frmMDIHost.BringToFront()

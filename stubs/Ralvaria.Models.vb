@@ -1,0 +1,281 @@
+' Stand-in for the Ralvaria.Models library (data models, settings, page and data type names),
+' which no registry serves. Field names are the database columns of stubs/schema.sql.
+Imports System.Reflection
+
+Namespace Ralvaria.Models
+
+    Public Class BaseData
+        Public id As Integer = -1
+        Public deleted_at As Date?
+        Public lstDependencies As List(Of BaseDataDependency)
+
+        Public Overrides Function ToString() As String
+            Dim f As FieldInfo = Me.GetType().GetField("name")
+            If f IsNot Nothing Then Return CStr(f.GetValue(Me))
+            Return MyBase.ToString()
+        End Function
+
+        Public Shared Function GetTypeFromApplicationDataType(adt As modXPEModelDataTypes.ApplicationDataTypes) As Type
+            Return modXPEModelDataTypes.DataTypeClasses(adt)
+        End Function
+    End Class
+
+    Public Class BaseDataDependency
+        Public data As BaseData
+    End Class
+
+    Public Class UserData : Inherits BaseData
+        Public first_name As String = ""
+        Public last_name As String = ""
+        Public mi As String = ""
+        Public user_profile_id As Integer = -1
+        Public company_id As Integer = -1
+        Public employee_no As String = ""
+        Public telephone As String = ""
+        Public telephone_cell As String = ""
+        Public address_line_1 As String = ""
+        Public address_line_2 As String = ""
+        Public address_city As String = ""
+        Public state As String = ""
+        Public address_zip As String = ""
+        Public picture_id As Integer = -1
+        Public current_zone_id As Integer = -1
+        Public last_seen_timestamp As Date?
+        Public current_zone_timestamp As Date?
+    End Class
+
+    Public Class UserProfileData : Inherits BaseData
+        Public name As String = ""
+        Public is_default As Boolean
+        Public badge_layout_id As Integer = -1
+        Public can_login_handheld As Boolean
+    End Class
+
+    Public Class CompanyData : Inherits BaseData
+        Public name As String = ""
+    End Class
+
+    Public Class BadgeTypeData : Inherits BaseData
+        Public name As String = ""
+        Public uses_default_facility_code As Boolean
+        Public default_facility_code As Integer
+    End Class
+
+    Public Class GroupData : Inherits BaseData
+        Public name As String = ""
+    End Class
+
+    Public Class ZoneData : Inherits BaseData
+        Public name As String = ""
+    End Class
+
+    Public Class BadgeData : Inherits BaseData
+        Public badge_no As String = ""
+        Public activation_date As Date?
+        Public expiration_date As Date?
+        Public invalid As String = ""
+        Public facility_code As Integer
+        Public badge_type_id As Integer = -1
+        Public badge_field_data_1 As String = ""
+        Public badge_field_data_2 As String = ""
+        Public badge_field_data_3 As String = ""
+        Public user_id As Integer = -1
+        Public external_id As String = ""
+    End Class
+
+    ''' <summary>A badge id with several badge numbers and badge types.</summary>
+    Public Class ComplexBadgeData : Inherits BaseData
+        Public user_id As Integer = -1
+    End Class
+
+    Public Class PictureData : Inherits BaseData
+        Public picture As Byte()
+        Public picture_size As Integer
+        Public thumbnail As Byte()
+        Public tiny As Byte()
+    End Class
+
+    Public Class UDFData : Inherits BaseData
+        Public Enum UDFTypes
+            BOOL = 0
+            TEXT = 1
+            TIMESTAMP = 2
+        End Enum
+        Public name As String = ""
+        Public udf_type As UDFTypes
+        Public show_status As Boolean
+        Public user_profile_ids As String = ""
+        Public display_index As Integer
+    End Class
+
+    Public Class UsersUDFsData : Inherits BaseData
+        Public udf_id As Integer
+        Public user_id As Integer
+        Public value As String = ""
+        Public status As String = ""
+    End Class
+
+    Public Class GroupUserData : Inherits BaseData
+        Public group_id As Integer
+        Public user_id As Integer
+    End Class
+
+    Public Class UserZoneData : Inherits BaseData
+        Public zone_id As Integer
+        Public user_id As Integer
+    End Class
+
+    Public Class LoginData : Inherits BaseData
+        Public name As String = ""
+        Public must_change_password As Boolean
+        ''' <summary>Not columns: set to have the service store a new password.</summary>
+        Public update_password As Boolean
+        Public new_password As String
+    End Class
+
+    Public Class ReaderData : Inherits BaseData
+        Public name As String = ""
+    End Class
+
+    Public Class DoorData : Inherits BaseData
+        Public name As String = ""
+    End Class
+
+    Public Class ReaderStatusData : Inherits BaseData
+        Public reader_id As Integer
+    End Class
+
+    Public Class ReaderLocationData : Inherits BaseData
+        Public reader_id As Integer
+    End Class
+
+    Public Class ActivityData : Inherits BaseData
+        Public timestamp As Date?
+        Public user_id As Integer = -1
+    End Class
+
+    Public Class UserLastZoneData : Inherits BaseData
+        Public user_id As Integer
+        Public zone_id As Integer
+    End Class
+
+    Public Class AlarmActivityData : Inherits BaseData
+    End Class
+
+    Public Class AlarmNotificationData : Inherits BaseData
+        Public alarm_source_type As Integer
+    End Class
+
+    ''' <summary>The one settings row; its columns are the settings' names.</summary>
+    Public Class SettingsData : Inherits cSettingsVariables
+        Public id As Integer = -1
+
+        Public Function GetSettingsVariables() As cSettingsVariables
+            Return CType(MemberwiseClone(), cSettingsVariables)
+        End Function
+    End Class
+
+    Public Class cSettingsVariables
+        Public NCFirstName As String = ""
+        Public NCLastName As String = ""
+        Public AutoGenerateDecimal As Boolean
+        Public AutoIncrementBadge As Boolean
+        Public AutoGenerateHex As Boolean
+        Public IDefaultBadgeType As Integer
+        Public BUseExpirationDTP As Boolean
+        Public BShowDeletedRecords As Boolean
+        Public BShowBadgeExternalIdInGrid As Boolean
+        Public BShowFacilityCodeInGrid As Boolean
+        Public BShowBDF1 As Boolean
+        Public BShowBDF2 As Boolean
+        Public BShowBDF3 As Boolean
+        Public BDFWithType1 As String = ""
+        Public BDFWithType2 As String = ""
+        Public BDFWithType3 As String = ""
+        Public AutoPrintOnEnroll As Boolean
+        Public BEnforceStrictPassword As Boolean
+        Public TileImageSize As Integer
+
+        Public Function DeserializeHash(ByRef sHash As String) As Boolean
+            Throw New NotImplementedException("issue 5")
+        End Function
+
+        Public Sub LoadUDFs()
+            Throw New NotImplementedException("issue 5")
+        End Sub
+
+        Public Function GetChangedSettings() As Dictionary(Of String, Object)
+            Throw New NotImplementedException("issue 5")
+        End Function
+    End Class
+
+    ''' <summary>A badge data field's setting: "name" or "name,type".</summary>
+    Public Class UDFWithType
+        Public sName As String = ""
+        Public Sub New(sUDFWithType As String)
+            sName = Split(If(sUDFWithType, ""), ",")(0).Trim()
+        End Sub
+    End Class
+
+    Public Module modXPEModelDataTypes
+        Public Enum ApplicationDataTypes
+            USER = 1 : USERS = USER
+            USERPROFILE = 2 : USER_PROFILES = USERPROFILE
+            COMPANY = 3
+            BADGE_TYPE = 4 : BADGETYPE = BADGE_TYPE
+            ACCESS_LEVEL = 5 : GROUP = ACCESS_LEVEL
+            SUBSET_READER_AND_DOOR = 6
+            BADGE = 7 : BADGES = BADGE : SINGLE_BADGE = BADGE
+            COMPLEX_BADGE = 8
+            PICTURE = 9
+            UDFDATA = 10
+            USERS_UDF = 11 : USER_UDFS = USERS_UDF
+            LOGINDATA = 12
+            GROUP_USER = 13
+            USER_ZONE = 14
+        End Enum
+
+        Friend ReadOnly DataTypeClasses As New Dictionary(Of ApplicationDataTypes, Type) From {
+            {ApplicationDataTypes.USER, GetType(UserData)}, {ApplicationDataTypes.USERPROFILE, GetType(UserProfileData)},
+            {ApplicationDataTypes.COMPANY, GetType(CompanyData)}, {ApplicationDataTypes.BADGE_TYPE, GetType(BadgeTypeData)},
+            {ApplicationDataTypes.ACCESS_LEVEL, GetType(GroupData)}, {ApplicationDataTypes.SUBSET_READER_AND_DOOR, GetType(ZoneData)},
+            {ApplicationDataTypes.BADGE, GetType(BadgeData)}, {ApplicationDataTypes.COMPLEX_BADGE, GetType(ComplexBadgeData)},
+            {ApplicationDataTypes.PICTURE, GetType(PictureData)}, {ApplicationDataTypes.UDFDATA, GetType(UDFData)},
+            {ApplicationDataTypes.USERS_UDF, GetType(UsersUDFsData)}, {ApplicationDataTypes.LOGINDATA, GetType(LoginData)},
+            {ApplicationDataTypes.GROUP_USER, GetType(GroupUserData)}, {ApplicationDataTypes.USER_ZONE, GetType(UserZoneData)}}
+
+        ''' <summary>One value a page; the other names are the same page as the files call it.</summary>
+        Public Enum GUARD_PAGES
+            ACTIVITY = 0 : ViewActivity = ACTIVITY
+            ALARMS = 1 : ViewAlarms = ALARMS
+            EVENTS = 2 : ViewEvents = EVENTS
+            GUARD = 3 : Guests = GUARD
+            MUSTER = 4 : ViewMuster = MUSTER
+            OCCUPANCY = 5 : ViewOccupancy = OCCUPANCY
+            READER_STATUS = 6 : ViewReaders = READER_STATUS
+            EDU_ENROLL = 7 : EDUCATION_USERS = EDU_ENROLL : Guardians = EDU_ENROLL
+            HOSTED_ENROLL = 8 : ENROLL_NEW = HOSTED_ENROLL : HostUsers = HOSTED_ENROLL
+            BLUVISION_ENROLL = 9
+            QUESTIONNAIRE = 10
+            ADDEDITINFO = 11 : AddEditUserLocation = ADDEDITINFO
+            ISSUE_BADGES = 12
+            SERVICE_SETUP = 13
+            MDI_HOST = 14
+            ENROLL_VISITOR = 15
+            ListOccupancyChanges = 16
+        End Enum
+    End Module
+
+    Public Module modGuardSharedEnums
+        ''' <summary>sEnabledPages is a comma-separated list of page numbers; "" enables all.</summary>
+        Public Function GetEnabledListFromSettings(ByRef bAllEnabled As Boolean, sEnabledPages As String) As List(Of modXPEModelDataTypes.GUARD_PAGES)
+            Dim lst As New List(Of modXPEModelDataTypes.GUARD_PAGES)
+            For Each s In If(sEnabledPages, "").Split(","c)
+                If IsNumeric(s) Then lst.Add(CType(CInt(s), modXPEModelDataTypes.GUARD_PAGES))
+            Next
+            bAllEnabled = (lst.Count = 0)
+            Return lst
+        End Function
+    End Module
+
+End Namespace
