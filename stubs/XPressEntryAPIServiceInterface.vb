@@ -169,9 +169,48 @@ Namespace XPressEntryAPIServiceInterface
         Private m_sMachineName As String
         Private m_sIdToken As String
 
+        ''' <summary>With bUseTimer the database is polled this often for what changed since the last poll.</summary>
+        Public Shared PollIntervalMs As Integer = 1000
+        Private m_Timer As Threading.Timer
+        Private ReadOnly m_PollLock As New Object
+        Private m_bConnected As Boolean = True
+
         Public Sub New(sMachineName As String, res As LoginResult, sAppName As String, bValidateCert As Boolean, sCertID As String,
                        bUseTimer As Boolean, client As XPEApplicationServiceInterface.XPE_API_CLIENT)
             SetServiceConnectionDetails(sMachineName, res?.IdToken, bValidateCert, sCertID)
+            If bUseTimer Then m_Timer = New Threading.Timer(AddressOf Poll, Nothing, PollIntervalMs, PollIntervalMs)
+        End Sub
+
+        ''' <summary>
+        ''' One poll, on the timer's thread: raises the service's events for the rows changed since the
+        ''' last poll, and OnServiceStatusChanged when the database is lost or found again.
+        ''' </summary>
+        Public Sub Poll(Optional state As Object = Nothing)
+            If Not Threading.Monitor.TryEnter(m_PollLock) Then Return
+            Try
+                CheckConnection()
+                PollData()
+                PollDevices()
+                If Not m_bConnected Then
+                    m_bConnected = True
+                    RaiseEvent OnServiceStatusChanged(True, modXPEDataTypes.CONNECTION_STATUS.CONNECTED, "")
+                End If
+            Catch ex As Exception
+                If m_bConnected Then
+                    m_bConnected = False
+                    RaiseEvent OnServiceStatusChanged(False, modXPEDataTypes.CONNECTION_STATUS.DISCONNECTED, ex.Message)
+                End If
+            Finally
+                Threading.Monitor.Exit(m_PollLock)
+            End Try
+        End Sub
+
+        ''' <summary>Activity, data changes, events, settings and UDFs (issue 5).</summary>
+        Partial Private Sub PollData()
+        End Sub
+
+        ''' <summary>Alarms, users' zones and readers (issue 6).</summary>
+        Partial Private Sub PollDevices()
         End Sub
 
         Public Sub SetServiceConnectionDetails(sMachineName As String, sIdToken As String, bValidateCert As Boolean, sCertID As String)
@@ -189,10 +228,16 @@ Namespace XPressEntryAPIServiceInterface
         End Sub
 
         Public Sub CloseChannel()
+            Dispose()
             XPEDatabase.Close()
         End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose
+            If m_Timer IsNot Nothing Then m_Timer.Dispose()
+            m_Timer = Nothing
+            ' Waits for a poll under way to end.
+            SyncLock m_PollLock
+            End SyncLock
         End Sub
 
         Private Shared Function TableOf(adt As modXPEModelDataTypes.ApplicationDataTypes) As String
