@@ -135,6 +135,7 @@ Namespace Ralvaria.Models
 
     Public Class ReaderData : Inherits BaseData
         Public name As String = ""
+        Public reader_type As String = ""
     End Class
 
     Public Class DoorData : Inherits BaseData

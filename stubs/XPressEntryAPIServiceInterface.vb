@@ -385,16 +385,35 @@ Namespace XPressEntryAPIServiceInterface
             Throw New NotImplementedException("issue 3")
         End Function
 
+        ''' <summary>The readers of the handheld kind, by name.</summary>
         Public Function GetAllHandhelds(ByRef sErr As String) As List(Of ReaderData)
-            Throw New NotImplementedException("issue 7")
+            Try
+                CheckConnection()
+                Return Rows(GetType(ReaderData), "reader_type = 'handheld' AND deleted_at IS NULL ORDER BY name").Cast(Of ReaderData).ToList()
+            Catch ex As Exception
+                sErr = ex.Message
+                Return Nothing
+            End Try
         End Function
 
         Public Function GetAllDoors(ByRef sErr As String) As List(Of DoorData)
-            Throw New NotImplementedException("issue 7")
+            Try
+                CheckConnection()
+                Return Rows(GetType(DoorData), "deleted_at IS NULL ORDER BY name").Cast(Of DoorData).ToList()
+            Catch ex As Exception
+                sErr = ex.Message
+                Return Nothing
+            End Try
         End Function
 
+        ''' <summary>Stores the control message for each reader named, for the handhelds to fetch.</summary>
         Public Function SendHandheldControlMessage(lstReaderIDs As List(Of Integer), iControlMessage As Integer, iUserID As Integer, sMsg As String) As Boolean
-            Throw New NotImplementedException("issue 7")
+            CheckConnection()
+            For Each iReaderID In lstReaderIDs
+                XPEDatabase.Exec("INSERT INTO handheld_control_messages (reader_id, control_message, user_id, message, created_at) VALUES (@p0, @p1, @p2, @p3, @p4)",
+                                 iReaderID, iControlMessage, iUserID, sMsg, Date.UtcNow)
+            Next
+            Return True
         End Function
     End Class
 

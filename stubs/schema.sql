@@ -27,6 +27,8 @@ CREATE TABLE user_zones (id INTEGER PRIMARY KEY AUTOINCREMENT, zone_id INTEGER, 
 CREATE TABLE readers (id INTEGER PRIMARY KEY AUTOINCREMENT, name TEXT, device_id TEXT, reader_type TEXT, deleted_at DATETIME);
 CREATE TABLE doors (id INTEGER PRIMARY KEY AUTOINCREMENT, name TEXT, deleted_at DATETIME);
 CREATE TABLE activity (id INTEGER PRIMARY KEY AUTOINCREMENT, timestamp DATETIME, user_id INTEGER DEFAULT -1, deleted_at DATETIME);
+CREATE TABLE handheld_control_messages (id INTEGER PRIMARY KEY AUTOINCREMENT, reader_id INTEGER, control_message INTEGER,
+  user_id INTEGER, message TEXT, created_at DATETIME);
 CREATE TABLE logs (id INTEGER PRIMARY KEY AUTOINCREMENT, message TEXT, log_type INTEGER, log_source INTEGER, created_at DATETIME);
 -- enabled_pages: comma-separated page numbers, '' = all; startup_page 8 = Enroll.
 CREATE TABLE logins (id INTEGER PRIMARY KEY AUTOINCREMENT, name TEXT UNIQUE, password_hash TEXT,

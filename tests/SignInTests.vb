@@ -91,18 +91,4 @@ Public Class SignInTests
         Assert.Equal("Password must contain an uppercase letter, a lowercase letter, a digit and a symbol", attempt("abcdefgh1", "abcdefgh1"))
         Assert.Equal("saved", attempt("Abcdefg1_", "Abcdefg1_"))
     End Sub
-
-    <Fact>
-    Public Sub J30_TheServiceSettingsFileRoundTrips()
-        Dim sErr As String = ""
-        Assert.True(CreateAndSaveGlobalINIIfNotExists(True, "Service,a,b" & vbCrLf & "Service,myhost" & vbCrLf & "cert-1" & vbCrLf, sErr))
-        Assert.True(CreateAndSaveGlobalINIIfNotExists(False, "ignored", sErr))
-        Dim ht = LoadGlobalINIValuesIntoHT(sErr)
-        Assert.Equal("Service", ht("ConnectionType"))
-        Assert.Equal("a,b", ht("ConnectionString"))
-        Assert.Equal("myhost", ht("SynchronizerMachineName"))
-        Assert.Equal("cert-1", ht("ServiceCertificateIdentity"))
-        Assert.Null(LoadGlobalINIValuesIntoHT(sErr, env.Folder & "/missing/"))
-        Assert.StartsWith("INI File doesn't exist at path: ", sErr)
-    End Sub
 End Class

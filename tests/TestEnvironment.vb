@@ -45,6 +45,8 @@ Public Class TestEnvironment
     Public Sub Dispose() Implements IDisposable.Dispose
         g_bLoggingOut = True
         If g_frmLogin IsNot Nothing Then modGuard.LogOut()
+        If g_cXPEAPIService IsNot Nothing Then g_cXPEAPIService.Dispose()
+        g_cXPEAPIService = Nothing
         For Each f In Application.OpenForms.Cast(Of Form).ToList()
             f.Close()
         Next
