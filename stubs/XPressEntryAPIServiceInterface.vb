@@ -385,25 +385,22 @@ Namespace XPressEntryAPIServiceInterface
             Throw New NotImplementedException("issue 3")
         End Function
 
-        ''' <summary>The readers of the handheld kind, by name.</summary>
-        Public Function GetAllHandhelds(ByRef sErr As String) As List(Of ReaderData)
+        Private Function RowsOf(Of T)(sWhere As String, ByRef sErr As String) As List(Of T)
             Try
                 CheckConnection()
-                Return Rows(GetType(ReaderData), "reader_type = 'handheld' AND deleted_at IS NULL ORDER BY name").Cast(Of ReaderData).ToList()
+                Return Rows(GetType(T), sWhere).Cast(Of T).ToList()
             Catch ex As Exception
                 sErr = ex.Message
                 Return Nothing
             End Try
         End Function
 
+        Public Function GetAllHandhelds(ByRef sErr As String) As List(Of ReaderData)
+            Return RowsOf(Of ReaderData)("reader_type = 'handheld' AND deleted_at IS NULL ORDER BY name", sErr)
+        End Function
+
         Public Function GetAllDoors(ByRef sErr As String) As List(Of DoorData)
-            Try
-                CheckConnection()
-                Return Rows(GetType(DoorData), "deleted_at IS NULL ORDER BY name").Cast(Of DoorData).ToList()
-            Catch ex As Exception
-                sErr = ex.Message
-                Return Nothing
-            End Try
+            Return RowsOf(Of DoorData)("deleted_at IS NULL ORDER BY name", sErr)
         End Function
 
         ''' <summary>Stores the control message for each reader named, for the handhelds to fetch.</summary>
