@@ -26,7 +26,7 @@ Public Class frmLogin
     End Sub
 
     Private Sub btnServiceSetup_Click(sender As Object, e As EventArgs) Handles btnServiceSetup.Click
-        If g_frmServiceSetup Is Nothing OrElse g_frmServiceSetup.IsDisposed Then g_frmServiceSetup = New frmServiceSetup
+        If g_frmServiceSetup Is Nothing Then g_frmServiceSetup = New frmServiceSetup
         g_frmServiceSetup.Show()
         g_frmServiceSetup.BringToFront()
     End Sub

@@ -32,6 +32,11 @@ Public Class frmMDIHost
         Throw New NotImplementedException("issue 6")
     End Sub
 
+    ''' <summary>The pages open when the window closes are the layout of the next sign-in.</summary>
+    Private Sub frmMDIHost_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
+        SavePanelLocationsToMySettings()
+    End Sub
+
     Private Sub btnCloseError_Click(sender As Object, e As EventArgs) Handles btnCloseError.Click
         modGuard.CloseErrorMsg()
     End Sub

@@ -13,6 +13,10 @@ Public Class frmServiceSetup
         End If
     End Sub
 
+    Private Sub frmServiceSetup_FormClosed(sender As Object, e As FormClosedEventArgs) Handles MyBase.FormClosed
+        g_frmServiceSetup = Nothing
+    End Sub
+
     Public Sub UpdateServiceStatus(bConnected As Boolean, sMsg As String)
         lblStatus.Text = "Status: " & If(bConnected, "connected", "not connected") & If(String.IsNullOrEmpty(sMsg), "", " - " & sMsg)
     End Sub

@@ -381,7 +381,7 @@ Module modGuard
             If (bAllEnabled OrElse lsEnabled.Contains(GUARD_PAGES.READER_STATUS)) Then
                 pg = MakeSurePageGlobalsAreCreated(GUARD_PAGES.READER_STATUS)
             End If
-        ElseIf persistString.StartsWith(prefix & ".frmHostUsers") Then
+        ElseIf persistString.StartsWith(prefix & ".frmHostUsers") OrElse persistString.StartsWith(GetType(frmHostUsers).FullName) Then
             ' All three enroll pages share frmHostUsers, so only the end of the persist string
             ' tells them apart. Any other frmHostUsers string falls back to GUARD.
             If persistString.EndsWith("frmEducationEnroll") Then

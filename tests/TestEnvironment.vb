@@ -44,6 +44,8 @@ Public Class TestEnvironment
 
     Public Sub Dispose() Implements IDisposable.Dispose
         g_bLoggingOut = True
+        g_bExitApp = False
+        If g_frmLogin IsNot Nothing AndAlso g_frmLogin.IsDisposed Then g_frmLogin = New frmLogin
         If g_frmLogin IsNot Nothing Then modGuard.LogOut()
         If g_cXPEAPIService IsNot Nothing Then g_cXPEAPIService.Dispose()
         g_cXPEAPIService = Nothing
