@@ -24,12 +24,49 @@ Public Class frmMDIHost
         OpenErrorMsg(smsg, Ralvaria.Utilities.Logging.LOG_TYPE.ERROR)
     End Sub
 
+    Private m_frmAlarmPopup As Form
+
+    ''' <summary>
+    ''' Shows the new-alarm count by source in a small window at the lower right, which a click
+    ''' closes; a later notification replaces its text. Comes on the poll's thread.
+    ''' </summary>
     Public Sub ShowAlarmNotificationPopup(notifications As List(Of AlarmNotificationData))
-        Throw New NotImplementedException("issue 6")
+        If InvokeRequired Then
+            BeginInvoke(New Action(Of List(Of AlarmNotificationData))(AddressOf ShowAlarmNotificationPopup), notifications)
+            Return
+        End If
+        If m_frmAlarmPopup Is Nothing OrElse m_frmAlarmPopup.IsDisposed Then
+            m_frmAlarmPopup = New Form With {.Text = "New Alarms", .FormBorderStyle = FormBorderStyle.FixedToolWindow, .ShowInTaskbar = False,
+                                             .StartPosition = FormStartPosition.Manual, .Size = New Size(260, 140), .Owner = Me}
+            Dim lbl As New Label With {.Dock = DockStyle.Fill, .BackColor = Color.LightYellow, .Padding = New Padding(8)}
+            AddHandler lbl.Click, Sub() m_frmAlarmPopup.Close()
+            m_frmAlarmPopup.Controls.Add(lbl)
+        End If
+        m_frmAlarmPopup.Controls(0).Text = GetAlarmPopupMessage(notifications)
+        m_frmAlarmPopup.Location = New Point(Right - 270, Bottom - 170)
+        m_frmAlarmPopup.Show()
     End Sub
 
+    ''' <summary>Prints the report's lines on the default printer, titled by its first line; a failure shows in the error box.</summary>
     Public Sub PrintLocalReport(smsg As String)
-        Throw New NotImplementedException("issue 6")
+        Dim asLines = smsg.Replace(vbCr, "").Split(CChar(vbLf))
+        Dim iLine = 0
+        Try
+            Using doc As New Printing.PrintDocument With {.DocumentName = asLines(0)}, fnt As New Font(FontFamily.GenericMonospace, 10)
+                AddHandler doc.PrintPage, Sub(sender, e)
+                                              Dim y = e.MarginBounds.Top
+                                              While iLine < asLines.Length AndAlso y + fnt.Height <= e.MarginBounds.Bottom
+                                                  e.Graphics.DrawString(asLines(iLine), fnt, Brushes.Black, e.MarginBounds.Left, y)
+                                                  y += fnt.Height
+                                                  iLine += 1
+                                              End While
+                                              e.HasMorePages = iLine < asLines.Length
+                                          End Sub
+                doc.Print()
+            End Using
+        Catch ex As Exception
+            ShowErrorMessage("Could not print the report: " & ex.Message)
+        End Try
     End Sub
 
     Private Sub btnCloseError_Click(sender As Object, e As EventArgs) Handles btnCloseError.Click

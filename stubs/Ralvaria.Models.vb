@@ -135,31 +135,47 @@ Namespace Ralvaria.Models
 
     Public Class ReaderData : Inherits BaseData
         Public name As String = ""
+        Public reader_type As String = ""
+        ''' <summary>Whether the reader's stream is connected; door_id the door it serves.</summary>
+        Public connected As Boolean
+        Public door_id As Integer = -1
+        Public status As String = ""
+        Public location As String = ""
     End Class
 
     Public Class DoorData : Inherits BaseData
         Public name As String = ""
+        Public status As String = ""
     End Class
 
     Public Class ReaderStatusData : Inherits BaseData
         Public reader_id As Integer
+        Public status As String = ""
     End Class
 
     Public Class ReaderLocationData : Inherits BaseData
         Public reader_id As Integer
+        Public location As String = ""
     End Class
 
     Public Class ActivityData : Inherits BaseData
         Public timestamp As Date?
         Public user_id As Integer = -1
+        ''' <summary>The zone the activity puts its user in (0: outside every zone); -1: none.</summary>
+        Public zone_id As Integer = -1
     End Class
 
     Public Class UserLastZoneData : Inherits BaseData
         Public user_id As Integer
         Public zone_id As Integer
+        Public timestamp As Date?
     End Class
 
     Public Class AlarmActivityData : Inherits BaseData
+        Public timestamp As Date?
+        Public alarm_source_type As Integer
+        Public description As String = ""
+        Public acknowledged As Boolean
     End Class
 
     Public Class AlarmNotificationData : Inherits BaseData

@@ -385,14 +385,6 @@ Namespace XPressEntryAPIServiceInterface
             Throw New NotImplementedException("issue 3")
         End Function
 
-        Public Function GetAllHandhelds(ByRef sErr As String) As List(Of ReaderData)
-            Throw New NotImplementedException("issue 7")
-        End Function
-
-        Public Function GetAllDoors(ByRef sErr As String) As List(Of DoorData)
-            Throw New NotImplementedException("issue 7")
-        End Function
-
         Public Function SendHandheldControlMessage(lstReaderIDs As List(Of Integer), iControlMessage As Integer, iUserID As Integer, sMsg As String) As Boolean
             Throw New NotImplementedException("issue 7")
         End Function

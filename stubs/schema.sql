@@ -45,3 +45,19 @@ INSERT INTO settings (id) VALUES (1);
 -- The first login; its password is "admin" and must be changed at the first sign-in.
 INSERT INTO logins (name, password_hash, must_change_password, is_admin, can_edit, can_view, can_print_badges, allow_update_badge)
   VALUES ('admin', '8c6976e5b5410415bde908bd4dee15dfb167a9c873fc4bb8a81f6f2ab448a918', 1, 1, 1, 1, 1, 1);
+-- Devices and alarms: readers' stream, door, status and location; doors' state; alarms; the zone an
+-- activity puts its user in (-1: none, 0: outside), which the service records on the user.
+ALTER TABLE readers ADD COLUMN connected BOOLEAN DEFAULT 0;
+ALTER TABLE readers ADD COLUMN door_id INTEGER DEFAULT -1;
+ALTER TABLE readers ADD COLUMN status TEXT DEFAULT '';
+ALTER TABLE readers ADD COLUMN location TEXT DEFAULT '';
+ALTER TABLE doors ADD COLUMN status TEXT DEFAULT '';
+ALTER TABLE activity ADD COLUMN zone_id INTEGER DEFAULT -1;
+CREATE TABLE alarms (id INTEGER PRIMARY KEY AUTOINCREMENT, timestamp DATETIME, alarm_source_type INTEGER DEFAULT 0,
+  description TEXT DEFAULT '', acknowledged BOOLEAN DEFAULT 0, deleted_at DATETIME);
+CREATE TRIGGER activity_zone AFTER INSERT ON activity BEGIN
+  UPDATE users SET last_seen_timestamp = NEW.timestamp,
+    current_zone_id = CASE WHEN NEW.zone_id >= 0 THEN NEW.zone_id ELSE current_zone_id END,
+    current_zone_timestamp = CASE WHEN NEW.zone_id >= 0 THEN NEW.timestamp ELSE current_zone_timestamp END
+  WHERE id = NEW.user_id;
+END;
