@@ -23,7 +23,8 @@ Namespace XPressEntryAPIServiceInterface
             {GetType(BadgeData), "badges"}, {GetType(ComplexBadgeData), "complex_badges"}, {GetType(PictureData), "pictures"},
             {GetType(UDFData), "udfs"}, {GetType(UsersUDFsData), "users_udfs"}, {GetType(LoginData), "logins"},
             {GetType(GroupUserData), "group_users"}, {GetType(UserZoneData), "user_zones"}, {GetType(SettingsData), "settings"},
-            {GetType(ReaderData), "readers"}, {GetType(DoorData), "doors"}, {GetType(ActivityData), "activity"}}
+            {GetType(ReaderData), "readers"}, {GetType(DoorData), "doors"}, {GetType(ActivityData), "activity"},
+            {GetType(AlarmActivityData), "alarms"}}
 
         Public Function DatabasePath() As String
             Dim s = Environment.GetEnvironmentVariable("XPE_DB")
