@@ -24,9 +24,12 @@ CREATE TABLE users_udfs (id INTEGER PRIMARY KEY AUTOINCREMENT, udf_id INTEGER, u
   deleted_at DATETIME);
 CREATE TABLE group_users (id INTEGER PRIMARY KEY AUTOINCREMENT, group_id INTEGER, user_id INTEGER, deleted_at DATETIME);
 CREATE TABLE user_zones (id INTEGER PRIMARY KEY AUTOINCREMENT, zone_id INTEGER, user_id INTEGER, deleted_at DATETIME);
-CREATE TABLE readers (id INTEGER PRIMARY KEY AUTOINCREMENT, name TEXT, device_id TEXT, reader_type TEXT, deleted_at DATETIME);
-CREATE TABLE doors (id INTEGER PRIMARY KEY AUTOINCREMENT, name TEXT, deleted_at DATETIME);
-CREATE TABLE activity (id INTEGER PRIMARY KEY AUTOINCREMENT, timestamp DATETIME, user_id INTEGER DEFAULT -1, deleted_at DATETIME);
+CREATE TABLE readers (id INTEGER PRIMARY KEY AUTOINCREMENT, name TEXT, device_id TEXT, reader_type TEXT,
+  connected BOOLEAN DEFAULT 0, door_id INTEGER DEFAULT -1, status TEXT DEFAULT '', location TEXT DEFAULT '', deleted_at DATETIME);
+CREATE TABLE doors (id INTEGER PRIMARY KEY AUTOINCREMENT, name TEXT, status TEXT DEFAULT '', deleted_at DATETIME);
+-- zone_id: the zone the activity puts its user in (-1: none, 0: outside), which a trigger records on the user.
+CREATE TABLE activity (id INTEGER PRIMARY KEY AUTOINCREMENT, timestamp DATETIME, user_id INTEGER DEFAULT -1, zone_id INTEGER DEFAULT -1,
+  deleted_at DATETIME);
 CREATE TABLE handheld_control_messages (id INTEGER PRIMARY KEY AUTOINCREMENT, reader_id INTEGER, control_message INTEGER,
   user_id INTEGER, message TEXT, created_at DATETIME);
 CREATE TABLE logs (id INTEGER PRIMARY KEY AUTOINCREMENT, message TEXT, log_type INTEGER, log_source INTEGER, created_at DATETIME);
@@ -47,14 +50,6 @@ INSERT INTO settings (id) VALUES (1);
 -- The first login; its password is "admin" and must be changed at the first sign-in.
 INSERT INTO logins (name, password_hash, must_change_password, is_admin, can_edit, can_view, can_print_badges, allow_update_badge)
   VALUES ('admin', '8c6976e5b5410415bde908bd4dee15dfb167a9c873fc4bb8a81f6f2ab448a918', 1, 1, 1, 1, 1, 1);
--- Devices and alarms: readers' stream, door, status and location; doors' state; alarms; the zone an
--- activity puts its user in (-1: none, 0: outside), which the service records on the user.
-ALTER TABLE readers ADD COLUMN connected BOOLEAN DEFAULT 0;
-ALTER TABLE readers ADD COLUMN door_id INTEGER DEFAULT -1;
-ALTER TABLE readers ADD COLUMN status TEXT DEFAULT '';
-ALTER TABLE readers ADD COLUMN location TEXT DEFAULT '';
-ALTER TABLE doors ADD COLUMN status TEXT DEFAULT '';
-ALTER TABLE activity ADD COLUMN zone_id INTEGER DEFAULT -1;
 CREATE TABLE alarms (id INTEGER PRIMARY KEY AUTOINCREMENT, timestamp DATETIME, alarm_source_type INTEGER DEFAULT 0,
   description TEXT DEFAULT '', acknowledged BOOLEAN DEFAULT 0, deleted_at DATETIME);
 CREATE TRIGGER activity_zone AFTER INSERT ON activity BEGIN
