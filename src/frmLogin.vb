@@ -15,6 +15,10 @@ Public Class frmLogin
     End Function
 
     Public Sub UpdateServiceStatus(bConnected As Boolean, sMsg As String)
+        If InvokeRequired Then
+            BeginInvoke(New Action(Of Boolean, String)(AddressOf UpdateServiceStatus), bConnected, sMsg)
+            Return
+        End If
         lblStatus.Text = "Status: " & If(bConnected, "connected", "not connected") & If(String.IsNullOrEmpty(sMsg), "", " - " & sMsg)
     End Sub
 

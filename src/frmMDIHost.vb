@@ -8,6 +8,10 @@ Public Class frmMDIHost
     End Sub
 
     Public Sub UpdateServiceStatus(bConnected As Boolean, sMsg As String)
+        If InvokeRequired Then
+            BeginInvoke(New Action(Of Boolean, String)(AddressOf UpdateServiceStatus), bConnected, sMsg)
+            Return
+        End If
         tsslStatus.Text = "Status: " & If(bConnected, "connected", "not connected") & If(String.IsNullOrEmpty(sMsg), "", " - " & sMsg)
     End Sub
 
@@ -21,6 +25,10 @@ Public Class frmMDIHost
     End Sub
 
     Public Sub ShowErrorMessage(smsg As String)
+        If InvokeRequired Then
+            BeginInvoke(New Action(Of String)(AddressOf ShowErrorMessage), smsg)
+            Return
+        End If
         OpenErrorMsg(smsg, Ralvaria.Utilities.Logging.LOG_TYPE.ERROR)
     End Sub
 

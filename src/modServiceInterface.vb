@@ -173,8 +173,8 @@ Module modServiceInterface
             ' forms below are still notified.
             Try
                 If settings.GetChangedSettings.ContainsKey("TileImageSize") Then
-                    CType(frm, XPressEntryForms.frmMuster).UnbindImageList()
-                    CType(frm, XPressEntryForms.frmOccupancy).UnbindImageList()
+                    CType(modGuard.GetExistingForm(GUARD_PAGES.ViewMuster), XPressEntryForms.frmMuster)?.UnbindImageList()
+                    CType(modGuard.GetExistingForm(GUARD_PAGES.ViewOccupancy), XPressEntryForms.frmOccupancy)?.UnbindImageList()
                     ' The old shared image list is disposed before a new one is set up from
                     ' the new settings. The muster and occupancy lists are unbound from it
                     ' first.

@@ -152,6 +152,26 @@ Namespace Ralvaria.Models
     Public Class ActivityData : Inherits BaseData
         Public timestamp As Date?
         Public user_id As Integer = -1
+        Public reader_name As String = ""
+        Public event_id As Integer = -1
+        Public description As String = ""
+        ''' <summary>Not a column: the user's "last, first", as the service reads it with the row.</summary>
+        Public user_name As String = ""
+    End Class
+
+    Public Class EventData : Inherits BaseData
+        Public name As String = ""
+        Public timestamp As Date?
+    End Class
+
+    ''' <summary>An answer to a question a handheld reader asked a user.</summary>
+    Public Class QuestionnaireAnswerData : Inherits BaseData
+        Public timestamp As Date?
+        Public user_id As Integer = -1
+        Public reader_name As String = ""
+        Public question As String = ""
+        Public answer As String = ""
+        Public user_name As String = ""
     End Class
 
     Public Class UserLastZoneData : Inherits BaseData
@@ -196,16 +216,31 @@ Namespace Ralvaria.Models
         Public BEnforceStrictPassword As Boolean
         Public TileImageSize As Integer
 
+        ''' <summary>The settings as the service sends them: a JSON hash of each setting's name and value.</summary>
+        Public SerializedHash As String
+        ''' <summary>The hash before the save that SerializedHash comes from, if the service sent it.</summary>
+        Public PreviousHash As String
+        ''' <summary>The badge data fields' UDFs (BDFWithType1..3), as LoadUDFs reads them.</summary>
+        Public BDFUDFs As List(Of UDFWithType)
+
+        ''' <summary>Sets the settings from SerializedHash, which sHash gets; False when there is none.</summary>
         Public Function DeserializeHash(ByRef sHash As String) As Boolean
-            Throw New NotImplementedException("issue 5")
+            sHash = SerializedHash
+            If String.IsNullOrEmpty(sHash) Then Return False
+            Newtonsoft.Json.JsonConvert.PopulateObject(sHash, Me)
+            Return True
         End Function
 
         Public Sub LoadUDFs()
-            Throw New NotImplementedException("issue 5")
+            BDFUDFs = {BDFWithType1, BDFWithType2, BDFWithType3}.Select(Function(s) New UDFWithType(s)).ToList()
         End Sub
 
+        ''' <summary>The settings whose values in SerializedHash differ from PreviousHash, with their new values.</summary>
         Public Function GetChangedSettings() As Dictionary(Of String, Object)
-            Throw New NotImplementedException("issue 5")
+            Dim jNew = Newtonsoft.Json.Linq.JObject.Parse(SerializedHash)
+            Dim jOld = Newtonsoft.Json.Linq.JObject.Parse(If(PreviousHash, "{}"))
+            Return jNew.Properties().Where(Function(p) Not Newtonsoft.Json.Linq.JToken.DeepEquals(p.Value, jOld(p.Name))).
+                ToDictionary(Function(p) p.Name, Function(p) CType(p.Value, Newtonsoft.Json.Linq.JValue).Value)
         End Function
     End Class
 

@@ -178,6 +178,8 @@ Namespace XPressEntryAPIServiceInterface
         Public Sub New(sMachineName As String, res As LoginResult, sAppName As String, bValidateCert As Boolean, sCertID As String,
                        bUseTimer As Boolean, client As XPEApplicationServiceInterface.XPE_API_CLIENT)
             SetServiceConnectionDetails(sMachineName, res?.IdToken, bValidateCert, sCertID)
+            ' The first poll, at once, takes the rows as they are, so what comes after reaches the pages.
+            If bUseTimer Then Poll()
             If bUseTimer Then m_Timer = New Threading.Timer(AddressOf Poll, Nothing, PollIntervalMs, PollIntervalMs)
         End Sub
 
@@ -199,6 +201,7 @@ Namespace XPressEntryAPIServiceInterface
                 If m_bConnected Then
                     m_bConnected = False
                     RaiseEvent OnServiceStatusChanged(False, modXPEDataTypes.CONNECTION_STATUS.DISCONNECTED, ex.Message)
+                    RaiseEvent OnShowErrorMessage(ex.Message)
                 End If
             Finally
                 Threading.Monitor.Exit(m_PollLock)

@@ -26,7 +26,12 @@ CREATE TABLE group_users (id INTEGER PRIMARY KEY AUTOINCREMENT, group_id INTEGER
 CREATE TABLE user_zones (id INTEGER PRIMARY KEY AUTOINCREMENT, zone_id INTEGER, user_id INTEGER, deleted_at DATETIME);
 CREATE TABLE readers (id INTEGER PRIMARY KEY AUTOINCREMENT, name TEXT, device_id TEXT, reader_type TEXT, deleted_at DATETIME);
 CREATE TABLE doors (id INTEGER PRIMARY KEY AUTOINCREMENT, name TEXT, deleted_at DATETIME);
-CREATE TABLE activity (id INTEGER PRIMARY KEY AUTOINCREMENT, timestamp DATETIME, user_id INTEGER DEFAULT -1, deleted_at DATETIME);
+CREATE TABLE activity (id INTEGER PRIMARY KEY AUTOINCREMENT, timestamp DATETIME, user_id INTEGER DEFAULT -1, deleted_at DATETIME,
+  reader_name TEXT DEFAULT '', event_id INTEGER DEFAULT -1, description TEXT DEFAULT '');
+-- An event (a gathering, a drill) whose activity the Events page lists; a handheld's questionnaire answers.
+CREATE TABLE events (id INTEGER PRIMARY KEY AUTOINCREMENT, name TEXT, timestamp DATETIME, deleted_at DATETIME);
+CREATE TABLE questionnaire_answers (id INTEGER PRIMARY KEY AUTOINCREMENT, timestamp DATETIME, user_id INTEGER DEFAULT -1,
+  reader_name TEXT DEFAULT '', question TEXT, answer TEXT, deleted_at DATETIME);
 CREATE TABLE logs (id INTEGER PRIMARY KEY AUTOINCREMENT, message TEXT, log_type INTEGER, log_source INTEGER, created_at DATETIME);
 -- enabled_pages: comma-separated page numbers, '' = all; startup_page 8 = Enroll.
 CREATE TABLE logins (id INTEGER PRIMARY KEY AUTOINCREMENT, name TEXT UNIQUE, password_hash TEXT,

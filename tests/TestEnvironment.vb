@@ -18,6 +18,8 @@ Public Class TestEnvironment
         Environment.SetEnvironmentVariable("XPE_APPDATA", Folder)
         Environment.SetEnvironmentVariable("XPE_DB", Path.Combine(Folder, "test.db"))
         XPressEntryClient.My.MySettings.Default.FormLocations = ""
+        ' The tests poll by calling Poll(), never on the timer.
+        cXPressEntryAPIServiceInterface.PollIntervalMs = Threading.Timeout.Infinite
         Dim sErr As String = ""
         CreateAndSaveGlobalINIIfNotExists(True, "Service,localhost" & vbCrLf & "Service,localhost" & vbCrLf, sErr)
     End Sub
