@@ -63,7 +63,7 @@ Namespace Global.XPressEntryForms
 
         Private Sub lvEvents_SelectedIndexChanged(sender As Object, e As EventArgs) Handles lvEvents.SelectedIndexChanged
             lvActivity.Items.Clear()
-            HandleServerActivity(m_Api.GetRows(Of ActivityData)("x.event_id = @p0", SelectedEventID()))
+            If SelectedEventID() > 0 Then HandleServerActivity(m_Api.GetRows(Of ActivityData)("x.event_id = @p0", SelectedEventID()))
         End Sub
     End Class
 
