@@ -8,7 +8,7 @@ Namespace Global.XPressEntryForms
 
         Private m_bUnacknowledgedOnly As Boolean
         Private ReadOnly m_api As XPressEntryAPIServiceInterface.cXPressEntryAPIServiceInterface
-        Friend ReadOnly lvAlarms As ListView = NewListView("Time", "Source", "Description", "Acknowledged")
+        Friend ReadOnly lvAlarms As ListView = cSharedClientHelpers.NewListView("Time", "Source", "Description", "Acknowledged")
 
         Public Sub New(api As XPressEntryAPIServiceInterface.cXPressEntryAPIServiceInterface, settings As cSettingsVariables, host As Form)
             Me.Text = "Alarms"

@@ -4,7 +4,7 @@ Namespace Global.XPressEntryForms
     Public Class frmListOccupancyChanges
         Inherits WeifenLuo.WinFormsUI.Docking.DockContent
 
-        Friend ReadOnly lvChanges As ListView = NewListView("Time", "User", "Zone")
+        Friend ReadOnly lvChanges As ListView = cSharedClientHelpers.NewListView("Time", "User", "Zone")
 
         Public Sub New()
             Me.Text = "Occupancy Changes"

@@ -8,8 +8,8 @@ Namespace Global.XPressEntryForms
         Inherits WeifenLuo.WinFormsUI.Docking.DockContent
 
         Private ReadOnly m_Occupants As cOccupants
-        Friend ReadOnly lvZones As ListView = NewListView("Zone", "Occupants")
-        Friend ReadOnly lvMuster As ListView = NewListView("Name", "Zone", "Entered", "Last Seen")
+        Friend ReadOnly lvZones As ListView = cSharedClientHelpers.NewListView("Zone", "Occupants")
+        Friend ReadOnly lvMuster As ListView = cSharedClientHelpers.NewListView("Name", "Zone", "Entered", "Last Seen")
 
         Public Sub New(api As XPressEntryAPIServiceInterface.cXPressEntryAPIServiceInterface, settings As cSettingsVariables, iClientReaderID As Integer,
                        sClientReaderName As String, oArg5 As Object, udfs As List(Of UDFData), appSettings As System.Configuration.ApplicationSettingsBase)
@@ -21,7 +21,7 @@ Namespace Global.XPressEntryForms
             AddHandler lvZones.SelectedIndexChanged, Sub() FillFilteredMuster()
             Controls.Add(lvMuster)
             Controls.Add(lvZones)
-            lvMuster.LargeImageList = cSharedClientHelpers.TileImageList
+            lvMuster.LargeImageList = cSharedClientHelpers.SharedClientImageList
         End Sub
 
         Protected Overrides Sub OnLoad(e As EventArgs)
@@ -37,7 +37,7 @@ Namespace Global.XPressEntryForms
 
         ''' <summary>Binds the shared tile image list, made anew when its size setting changed.</summary>
         Public Sub HandleSettingsChanged(settings As cSettingsVariables)
-            OnUIThread(Me, Sub() lvMuster.LargeImageList = cSharedClientHelpers.TileImageList)
+            OnUIThread(Me, Sub() lvMuster.LargeImageList = cSharedClientHelpers.SharedClientImageList)
         End Sub
 
         ''' <summary>The muster list shows no custom fields, so nothing changes.</summary>

@@ -14,7 +14,7 @@ Namespace Global.XPressEntryForms
         Friend ReadOnly cboZone As New ComboBox With {.DropDownStyle = ComboBoxStyle.DropDownList, .Width = 220}
         Friend ReadOnly lblCount As New Label With {.AutoSize = True, .Padding = New Padding(6)}
         Friend WithEvents btnReport As New Button With {.Text = "Print Report", .AutoSize = True}
-        Friend ReadOnly lvOccupants As ListView = NewListView("Name", "Zone", "Entered", "Last Seen")
+        Friend ReadOnly lvOccupants As ListView = cSharedClientHelpers.NewListView("Name", "Zone", "Entered", "Last Seen")
 
         Public Sub New(api As XPressEntryAPIServiceInterface.cXPressEntryAPIServiceInterface, settings As cSettingsVariables, udfs As List(Of UDFData),
                        appSettings As System.Configuration.ApplicationSettingsBase)
@@ -24,7 +24,7 @@ Namespace Global.XPressEntryForms
             pnl.Controls.AddRange({cboZone, btnReport, lblCount})
             Controls.Add(lvOccupants)
             Controls.Add(pnl)
-            lvOccupants.LargeImageList = cSharedClientHelpers.TileImageList
+            lvOccupants.LargeImageList = cSharedClientHelpers.SharedClientImageList
             AddHandler cboZone.SelectionChangeCommitted, Sub() UpdateDisplay(False)
         End Sub
 
@@ -39,7 +39,7 @@ Namespace Global.XPressEntryForms
 
         ''' <summary>Binds the shared tile image list, made anew when its size setting changed.</summary>
         Public Sub HandleSettingsChanged(settings As cSettingsVariables)
-            OnUIThread(Me, Sub() lvOccupants.LargeImageList = cSharedClientHelpers.TileImageList)
+            OnUIThread(Me, Sub() lvOccupants.LargeImageList = cSharedClientHelpers.SharedClientImageList)
         End Sub
 
         ''' <summary>The occupancy list shows no custom fields, so nothing changes.</summary>

@@ -11,8 +11,8 @@ Namespace Global.XPressEntryForms
 
         Public WithEvents SwitchViewToolStripMenuItem As New ToolStripMenuItem("Switch View")
         Public WithEvents StatusStrip1 As New StatusStrip
-        Friend ReadOnly lvReaders As ListView = NewListView("Reader", "Type", "Stream", "Door", "Status", "Location")
-        Friend ReadOnly lvDoors As ListView = NewListView("Door", "State")
+        Friend ReadOnly lvReaders As ListView = cSharedClientHelpers.NewListView("Reader", "Type", "Stream", "Door", "Status", "Location")
+        Friend ReadOnly lvDoors As ListView = cSharedClientHelpers.NewListView("Door", "State")
 
         Public Sub New(api As XPressEntryAPIServiceInterface.cXPressEntryAPIServiceInterface, settings As cSettingsVariables)
             Me.Text = "Reader Status"
@@ -50,11 +50,11 @@ Namespace Global.XPressEntryForms
             ReaderChanged(rData)
         End Sub
 
-        ''' <summary>Shows the reader in place of its row, or adds it; a deleted one is removed.</summary>
+        ''' <summary>Shows the reader in place of its row, or adds it; a deleted one, or one not a handheld, is removed.</summary>
         Public Sub ReaderChanged(r As ReaderData)
             OnUIThread(Me, Sub()
                                Dim door = lvDoors.Items(CStr(r.door_id))
-                               SetRow(lvReaders, CStr(r.id), If(r.deleted_at.HasValue, Nothing,
+                               SetRow(lvReaders, CStr(r.id), If(r.deleted_at.HasValue OrElse r.reader_type <> "handheld", Nothing,
                                       New ListViewItem({r.name, r.reader_type, If(r.connected, "Connected", "Disconnected"), If(door Is Nothing, "", door.Text), r.status, r.location}) With {
                                           .Tag = New ItemWithIDAndReaderDataRow(r.name, r.id, r)}))
                            End Sub)

@@ -17,14 +17,6 @@ Namespace Global.XPressEntryForms
             End If
         End Sub
 
-        Public Function NewListView(ParamArray asColumns As String()) As ListView
-            Dim lv As New ListView With {.View = View.Details, .FullRowSelect = True, .HideSelection = False, .Dock = DockStyle.Fill}
-            For Each s In asColumns
-                lv.Columns.Add(s, 150)
-            Next
-            Return lv
-        End Function
-
         ''' <summary>Puts item in place of lv's row named sName, else adds it (first with bTop); Nothing removes that row.</summary>
         Public Sub SetRow(lv As ListView, sName As String, item As ListViewItem, Optional bTop As Boolean = False)
             Dim old = lv.Items(sName)

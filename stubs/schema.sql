@@ -29,9 +29,13 @@ CREATE TABLE readers (id INTEGER PRIMARY KEY AUTOINCREMENT, name TEXT, device_id
 CREATE TABLE doors (id INTEGER PRIMARY KEY AUTOINCREMENT, name TEXT, status TEXT DEFAULT '', deleted_at DATETIME);
 -- zone_id: the zone the activity puts its user in (-1: none, 0: outside), which a trigger records on the user.
 CREATE TABLE activity (id INTEGER PRIMARY KEY AUTOINCREMENT, timestamp DATETIME, user_id INTEGER DEFAULT -1, zone_id INTEGER DEFAULT -1,
-  deleted_at DATETIME);
+  reader_name TEXT DEFAULT '', event_id INTEGER DEFAULT -1, description TEXT DEFAULT '', deleted_at DATETIME);
 CREATE TABLE handheld_control_messages (id INTEGER PRIMARY KEY AUTOINCREMENT, reader_id INTEGER, control_message INTEGER,
   user_id INTEGER, message TEXT, created_at DATETIME);
+-- An event (a gathering, a drill) whose activity the Events page lists; a handheld's questionnaire answers.
+CREATE TABLE events (id INTEGER PRIMARY KEY AUTOINCREMENT, name TEXT, timestamp DATETIME, deleted_at DATETIME);
+CREATE TABLE questionnaire_answers (id INTEGER PRIMARY KEY AUTOINCREMENT, timestamp DATETIME, user_id INTEGER DEFAULT -1,
+  reader_name TEXT DEFAULT '', question TEXT, answer TEXT, deleted_at DATETIME);
 CREATE TABLE logs (id INTEGER PRIMARY KEY AUTOINCREMENT, message TEXT, log_type INTEGER, log_source INTEGER, created_at DATETIME);
 -- enabled_pages: comma-separated page numbers, '' = all; startup_page 8 = Enroll.
 CREATE TABLE logins (id INTEGER PRIMARY KEY AUTOINCREMENT, name TEXT UNIQUE, password_hash TEXT,
