@@ -25,30 +25,30 @@ Partial Class frmServiceSetup
         Me.lblStatus = New System.Windows.Forms.Label()
         Me.SuspendLayout()
         Me.lblMachineName.Location = New System.Drawing.Point(20, 23)
-        Me.lblMachineName.Size = New System.Drawing.Size(130, 20)
+        Me.lblMachineName.Size = New System.Drawing.Size(145, 20)
         Me.lblMachineName.Text = "Service machine name:"
-        Me.txtMachineName.Location = New System.Drawing.Point(155, 20)
+        Me.txtMachineName.Location = New System.Drawing.Point(170, 20)
         Me.txtMachineName.Name = "txtMachineName"
         Me.txtMachineName.Size = New System.Drawing.Size(200, 20)
         Me.txtMachineName.TabIndex = 0
         Me.lblCertificateIdentity.Location = New System.Drawing.Point(20, 53)
-        Me.lblCertificateIdentity.Size = New System.Drawing.Size(130, 20)
+        Me.lblCertificateIdentity.Size = New System.Drawing.Size(145, 20)
         Me.lblCertificateIdentity.Text = "Certificate identity:"
-        Me.txtCertificateIdentity.Location = New System.Drawing.Point(155, 50)
+        Me.txtCertificateIdentity.Location = New System.Drawing.Point(170, 50)
         Me.txtCertificateIdentity.Name = "txtCertificateIdentity"
         Me.txtCertificateIdentity.Size = New System.Drawing.Size(200, 20)
         Me.txtCertificateIdentity.TabIndex = 1
-        Me.btnSave.Location = New System.Drawing.Point(155, 85)
+        Me.btnSave.Location = New System.Drawing.Point(170, 85)
         Me.btnSave.Name = "btnSave"
         Me.btnSave.Size = New System.Drawing.Size(95, 25)
         Me.btnSave.TabIndex = 2
         Me.btnSave.Text = "Save"
         Me.lblStatus.Location = New System.Drawing.Point(20, 122)
         Me.lblStatus.Name = "lblStatus"
-        Me.lblStatus.Size = New System.Drawing.Size(335, 35)
+        Me.lblStatus.Size = New System.Drawing.Size(350, 35)
         Me.lblStatus.Text = "Status: not connected"
         Me.AcceptButton = Me.btnSave
-        Me.ClientSize = New System.Drawing.Size(380, 165)
+        Me.ClientSize = New System.Drawing.Size(395, 165)
         Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.lblMachineName, Me.txtMachineName, Me.lblCertificateIdentity, Me.txtCertificateIdentity, Me.btnSave, Me.lblStatus})
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
         Me.MaximizeBox = False
