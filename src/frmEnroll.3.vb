@@ -295,7 +295,7 @@ Partial Public Class frmEnroll
         'Note: Complex Badges are just badge_ids with multiple badge_numbers and badge_types
         lBadgesWithSameUserIdToDelete = g_cXPEAPIService.FindDataObjects(ApplicationDataTypes.SINGLE_BADGE,
                                                    "user_id = '" & m_SelectedUserData.id & "' AND deleted_at IS NULL",
-                                                   1, -1, "", sErr, "")
+                                                   -1, -1, "", sErr, "")
 
         lComplexBadgesWithSameUserIDToDelete = g_cXPEAPIService.FindDataObjects(ApplicationDataTypes.COMPLEX_BADGE,
                                                                                "user_id = '" & m_SelectedUserData.id & "' AND deleted_at IS NULL",

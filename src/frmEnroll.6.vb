@@ -173,6 +173,11 @@ Partial Public Class frmEnroll
         For Each udfctrl As Control In flpUDF.Controls
             If TypeOf (udfctrl.Tag) Is String Then Continue For
             Dim existingUdf As UDFData = udfctrl.Tag
+            ' The stored row IDs in the checkbox and date box Tags belong to the person being
+            ' cleared; left there, the next person's save would take over that person's rows.
+            For Each c As Control In udfctrl.Controls
+                If TypeOf c Is CheckBox OrElse existingUdf.udf_type = UDFData.UDFTypes.TIMESTAMP Then c.Tag = Nothing
+            Next
 
             If existingUdf.udf_type = UDFData.UDFTypes.BOOL Then
                 ' The checkbox is the first child of a BOOL panel.
@@ -472,6 +477,8 @@ Partial Public Class frmEnroll
         ' This remembers which text box the chosen date is written to.
         m_sender = sender
         monthCalUserUDF.Show()
+        ' The calendar sits behind the UDF panel in the designer's order.
+        monthCalUserUDF.BringToFront()
     End Sub
 
     Private Sub monthCalUserUDF_DateSelected(sender As Object, e As DateRangeEventArgs) Handles monthCalUserUDF.DateSelected

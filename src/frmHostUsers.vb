@@ -237,12 +237,8 @@ Public Class frmHostUsers : Inherits WeifenLuo.WinFormsUI.Docking.DockContent
                 Try
                     If IsNumeric(ToolStripTextBoxCurrentRecord.Text) Then
                         Dim iForceSelectID As Integer = CInt(ToolStripTextBoxCurrentRecord.Text)
-                        ' This math uses m_iPageSize (200), not ILIMIT. For 450: 450 Mod 200 = 50,
-                        ' 450 - 50 + 1 = 401, 401 / 200 - 1 = 1.005, and CInt gives page 1.
-                        Dim iRound As Integer = iForceSelectID Mod m_iPageSize
-
-                        Dim iOffsetOfSelected As Integer = iForceSelectID - iRound + 1
-                        m_iCurrentPage = CInt(iOffsetOfSelected / m_iPageSize - 1)
+                        ' The page of ILIMIT records that holds the record: 1 to 1000 is page 0, 1001 page 1.
+                        m_iCurrentPage = (iForceSelectID - 1) \ ILIMIT
 
                     End If
                     ' Text that is not numeric leaves the page unchanged but still reloads. A
@@ -337,7 +333,7 @@ Public Class frmHostUsers : Inherits WeifenLuo.WinFormsUI.Docking.DockContent
             Dim sSearch As String = txtSearch.Text.Replace("'", "''")
             sToReturn = "((u.first_name LIKE '%" & sSearch & "%') OR "
             sToReturn &= "(u.last_name LIKE '%" & sSearch & "%') OR "
-            sToReturn &= "(u.employee_no LIKE '%" & sSearch & "%')) AND "
+            sToReturn &= "(u.employee_no LIKE '%" & sSearch & "%'))"
         End If
 
         If cboUserProfiles.SelectedIndex > -1 Then

@@ -103,20 +103,16 @@ Namespace Ralvaria.Forms
     End Module
 
     Public Class ControlFactory
-        ''' <summary>A new control of the same type with the same look and place; children are not cloned.</summary>
+        ''' <summary>
+        ''' A new control of the same type with the template's designer-set properties (look, place,
+        ''' tag) and its name; children are not cloned.
+        ''' </summary>
         Public Shared Function CloneCtrl(ctr As Control) As Control
             Dim c = CType(Activator.CreateInstance(ctr.GetType()), Control)
+            For Each pd As ComponentModel.PropertyDescriptor In ComponentModel.TypeDescriptor.GetProperties(ctr, {ComponentModel.BrowsableAttribute.Yes})
+                If Not pd.IsReadOnly AndAlso pd.ShouldSerializeValue(ctr) Then pd.SetValue(c, pd.GetValue(ctr))
+            Next
             c.Name = ctr.Name
-            c.Tag = ctr.Tag
-            c.Bounds = ctr.Bounds
-            c.Text = ctr.Text
-            c.Font = ctr.Font
-            c.ForeColor = ctr.ForeColor
-            c.BackColor = ctr.BackColor
-            c.Anchor = ctr.Anchor
-            c.Dock = ctr.Dock
-            c.Margin = ctr.Margin
-            c.Visible = ctr.Visible
             Return c
         End Function
     End Class
@@ -125,7 +121,7 @@ Namespace Ralvaria.Forms
         Private txtInput As New TextBox
         Private lblPrompt As New Label
 
-        ''' <summary>Asks for one line of text; result is OK or Cancel.</summary>
+        ''' <summary>Asks for one line of text; result is OK or Cancel, and Cancel gives "".</summary>
         Public Shared Function ShowInputForm(sPrompt As String, bPassword As Boolean, sTitle As String, sDefault As String, ByRef result As DialogResult,
                                              iWidth As Integer, iHeight As Integer, iLeft As Integer, iTop As Integer) As String
             Using frm As New frmInputBox
@@ -147,7 +143,7 @@ Namespace Ralvaria.Forms
                 frm.AcceptButton = btnOK
                 frm.CancelButton = btnCancel
                 result = frm.ShowDialog()
-                Return frm.txtInput.Text
+                Return If(result = DialogResult.OK, frm.txtInput.Text, "")
             End Using
         End Function
     End Class

@@ -47,9 +47,9 @@ End Namespace
 
 Namespace XPressReportsBackend
     Public Module modReportsFunctions
-        ''' <summary>Renders the badge layout for the user's badge and prints it.</summary>
+        ''' <summary>Renders the badge layout for the user's badge and prints it on the default printer.</summary>
         Public Function PrepareAndPrintBadge(iBadgeLayoutId As Integer, iBadgeID As Integer, iUserID As Integer, ByRef sErr As String) As Boolean
-            Throw New NotImplementedException("issue 3")
+            Return PrintBadge(iBadgeLayoutId, iBadgeID, iUserID, Nothing, sErr)
         End Function
     End Module
 End Namespace

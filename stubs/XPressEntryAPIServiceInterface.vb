@@ -376,15 +376,6 @@ Namespace XPressEntryAPIServiceInterface
             End Try
         End Function
 
-        Public Function GetUsersWithIncrement(iUserID As Integer, iLimit As Integer, iCurrentPage As Integer, sFilter As String,
-                                              ByRef iTotalRecords As Integer, ByRef sErr As String) As List(Of UserData)
-            Throw New NotImplementedException("issue 3")
-        End Function
-
-        Public Function GetNextBadge() As String
-            Throw New NotImplementedException("issue 3")
-        End Function
-
         Public Function GetAllHandhelds(ByRef sErr As String) As List(Of ReaderData)
             Throw New NotImplementedException("issue 7")
         End Function

@@ -45,3 +45,8 @@ INSERT INTO settings (id) VALUES (1);
 -- The first login; its password is "admin" and must be changed at the first sign-in.
 INSERT INTO logins (name, password_hash, must_change_password, is_admin, can_edit, can_view, can_print_badges, allow_update_badge)
   VALUES ('admin', '8c6976e5b5410415bde908bd4dee15dfb167a9c873fc4bb8a81f6f2ab448a918', 1, 1, 1, 1, 1, 1);
+-- Badge layouts, in hundredths of an inch (a card is 338 x 213): fields holds one "field,x,y" line a
+-- field of the user or badge (first_name, badge_no, company, ...); picture_* place the user's picture.
+CREATE TABLE badge_layouts (id INTEGER PRIMARY KEY AUTOINCREMENT, name TEXT, width INTEGER DEFAULT 338,
+  height INTEGER DEFAULT 213, fields TEXT DEFAULT '', picture_x INTEGER DEFAULT 0, picture_y INTEGER DEFAULT 0,
+  picture_w INTEGER DEFAULT 0, picture_h INTEGER DEFAULT 0, deleted_at DATETIME);
