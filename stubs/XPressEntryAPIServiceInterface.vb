@@ -368,6 +368,8 @@ Namespace XPressEntryAPIServiceInterface
             Try
                 CheckConnection()
                 iTotalRecords = CInt(XPEDatabase.Query("SELECT COUNT(*)" & USER_FROM & UserFilter(sFilter)).Rows(0)(0))
+                ' An offset past the end (the page list's Last button) gives the last page.
+                If iOffset >= iTotalRecords AndAlso iTotalRecords > 0 AndAlso iLimit > 0 Then iOffset = ((iTotalRecords - 1) \ iLimit) * iLimit
                 Dim dt = XPEDatabase.Query("SELECT u.*" & USER_FROM & UserFilter(sFilter) & USER_ORDER & " LIMIT " & iLimit & " OFFSET " & Math.Max(iOffset, 0))
                 Return XPEDatabase.ToObjects(GetType(UserData), dt).Cast(Of UserData).ToList()
             Catch ex As Exception
