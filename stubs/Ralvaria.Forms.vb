@@ -77,8 +77,8 @@ Namespace Ralvaria.Forms
             End Using
         End Function
 
-        ''' <summary>A JPEG copy no larger than iMaxSize pixels a side; bSquare crops it to a centred square first.</summary>
-        Public Function ConvertPictureToThumbnail(b As Byte(), Optional iMaxSize As Integer = 100, Optional iQuality As Integer = 75, Optional bSquare As Boolean = False) As Byte()
+        ''' <summary>A JPEG copy no larger than iMaxSize pixels a side (by default one small enough to store); bSquare crops it to a centred square first.</summary>
+        Public Function ConvertPictureToThumbnail(b As Byte(), Optional iMaxSize As Integer = 640, Optional iQuality As Integer = 75, Optional bSquare As Boolean = False) As Byte()
             Using src = ByteArrayToImage(b)
                 Dim crop As New Rectangle(0, 0, src.Width, src.Height)
                 If bSquare Then
