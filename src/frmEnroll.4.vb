@@ -133,10 +133,12 @@ Partial Public Class frmEnroll
     Private Sub btnRemoveUserBadge_Click(sender As Object, e As EventArgs) Handles btnRemoveUserBadge.Click
         If dgvBadges.SelectedRows.Count <> 0 Then
             If MsgBox("This will permanently delete this badge from this user.  Are you sure you want to do this?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
-                ' Walks backwards so that RemoveAt does not shift the rows still to be visited.
+                ' Walks backwards so that RemoveAt does not shift the rows still to be visited. The
+                ' selection is taken first, because removing a row selects the row that takes its place.
+                Dim lSelected = dgvBadges.SelectedRows.Cast(Of DataGridViewRow).Select(Function(r) r.Index).ToList()
                 For i = dgvBadges.Rows.Count - 1 To 0 Step -1
 
-                    If dgvBadges.Rows(i).Selected Then
+                    If lSelected.Contains(i) Then
                         Dim badgeToRemove = GetBadgeDataFromRow(i)
                         If badgeToRemove IsNot Nothing Then
                             ' Deletion is deferred. The id is queued for the save, and only the

@@ -207,14 +207,13 @@ Public Class EnrollTests
         Assert.Equal({"1 42"}, Column("SELECT user_id || ' ' || facility_code FROM badges WHERE badge_no = '2002'"))
         SelectUser("Doe, Jane")
         ed.dgvBadges.Rows(0).Cells("colBDF1").Value = "Sales"
-        ed.dgvBadges.ClearSelection()
-        ed.dgvBadges.Rows(1).Selected = True
+        ed.dgvBadges.CurrentCell = ed.dgvBadges.Rows(2).Cells("colBadges")
         Using New ModalAnswerer(ModalAnswerer.Reply(DialogResult.Yes))
             ed.btnRemoveUserBadge.PerformClick()
         End Using
         Assert.Equal(2, ed.dgvBadges.Rows.Count)
         ed.btnSave.PerformClick()
-        Assert.Equal({"1001 Sales", "2002 "}, Column("SELECT badge_no || ' ' || IFNULL(badge_field_data_1, '') FROM badges WHERE deleted_at IS NULL ORDER BY id"))
+        Assert.Equal({"1001 Sales", "1002 "}, Column("SELECT badge_no || ' ' || IFNULL(badge_field_data_1, '') FROM badges WHERE deleted_at IS NULL ORDER BY id"))
     End Sub
 
     <Fact>
