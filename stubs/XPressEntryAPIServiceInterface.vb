@@ -372,21 +372,14 @@ Namespace XPressEntryAPIServiceInterface
             Try
                 CheckConnection()
                 iTotalRecords = CInt(XPEDatabase.Query("SELECT COUNT(*)" & USER_FROM & UserFilter(sFilter)).Rows(0)(0))
+                ' An offset past the end (the page list's Last button) gives the last page.
+                If iOffset >= iTotalRecords AndAlso iTotalRecords > 0 AndAlso iLimit > 0 Then iOffset = ((iTotalRecords - 1) \ iLimit) * iLimit
                 Dim dt = XPEDatabase.Query("SELECT u.*" & USER_FROM & UserFilter(sFilter) & USER_ORDER & " LIMIT " & iLimit & " OFFSET " & Math.Max(iOffset, 0))
                 Return XPEDatabase.ToObjects(GetType(UserData), dt).Cast(Of UserData).ToList()
             Catch ex As Exception
                 sErr = ex.Message
                 Return Nothing
             End Try
-        End Function
-
-        Public Function GetUsersWithIncrement(iUserID As Integer, iLimit As Integer, iCurrentPage As Integer, sFilter As String,
-                                              ByRef iTotalRecords As Integer, ByRef sErr As String) As List(Of UserData)
-            Throw New NotImplementedException("issue 3")
-        End Function
-
-        Public Function GetNextBadge() As String
-            Throw New NotImplementedException("issue 3")
         End Function
 
         Private Function RowsOf(Of T)(sWhere As String, ByRef sErr As String) As List(Of T)

@@ -62,3 +62,8 @@ CREATE TRIGGER activity_zone AFTER INSERT ON activity BEGIN
     current_zone_timestamp = CASE WHEN NEW.zone_id >= 0 THEN NEW.timestamp ELSE current_zone_timestamp END
   WHERE id = NEW.user_id;
 END;
+-- Badge layouts, in hundredths of an inch (a card is 338 x 213): fields holds one "field,x,y" line a
+-- field of the user or badge (first_name, badge_no, company, ...); picture_* place the user's picture.
+CREATE TABLE badge_layouts (id INTEGER PRIMARY KEY AUTOINCREMENT, name TEXT, width INTEGER DEFAULT 338,
+  height INTEGER DEFAULT 213, fields TEXT DEFAULT '', picture_x INTEGER DEFAULT 0, picture_y INTEGER DEFAULT 0,
+  picture_w INTEGER DEFAULT 0, picture_h INTEGER DEFAULT 0, deleted_at DATETIME);
