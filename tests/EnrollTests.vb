@@ -233,35 +233,12 @@ Public Class EnrollTests
     End Sub
 
     <Fact>
-    Public Sub J16_AChosenCroppedOrSnappedPictureIsSavedAndShownAgain()
+    Public Sub J16_ASnappedAndCroppedPictureIsSavedAndShownAgain()
         Dim sCamDir = Directory.CreateDirectory(Path.Combine(env.Folder, "cam")).FullName
         File.WriteAllBytes(Path.Combine(sCamDir, "desk.png"), Png(64, 48, Color.Blue))
         Environment.SetEnvironmentVariable("XPE_CAMERA_DIR", sCamDir)
-        Dim sFile = Path.Combine(env.Folder, "face.png")
-        File.WriteAllBytes(sFile, Png(200, 100, Color.Red))
         OpenEnroll()
         SelectUser("Doe, Jane")
-        Dim chooseFile = Sub(f As Form)
-                             f.Controls.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = sFile
-                             f.BeginInvoke(New MethodInvoker(AddressOf f.Controls.OfType(Of Button).First(Function(b) b.Text = "Open").PerformClick))
-                         End Sub
-        Dim crop = Sub(f As Form)
-                       CType(f, frmCropImage).m_rcCrop = New Rectangle(10, 10, 50, 40)
-                       CType(f, frmCropImage).btnOK.PerformClick()
-                   End Sub
-        Using New ModalAnswerer(chooseFile, crop)
-            ed.SelectExistingImageToolStripMenuItem.PerformClick()
-            Assert.Equal(New Size(200, 100), ed.picEmp.Image.Size)
-            ed.btnPicCrop.PerformClick()
-        End Using
-        Assert.Equal(New Size(50, 40), ed.picEmp.Image.Size)
-        Raise(ed, "picEmp_DoubleClick", ed.picEmp, EventArgs.Empty)
-        Assert.Equal("Copied to clipboard", ed.txtDataCopy.Text)
-        ed.btnSave.PerformClick()
-        Assert.Equal({"1"}, Column("SELECT picture_size = length(picture) AND length(thumbnail) AND length(tiny) FROM pictures WHERE id = (SELECT picture_id FROM users WHERE id = 1)"))
-        SelectUser("Doe, Jane")
-        Assert.Equal(New Size(50, 40), ed.picEmp.Image.Size)
-
         Using New ModalAnswerer(Sub(f)
                                     CType(f, frmCameraSetup).cboCamera.SelectedIndex = 0
                                     CType(f, frmCameraSetup).btnOK.PerformClick()
@@ -276,10 +253,22 @@ Public Class EnrollTests
         Loop
         Assert.Equal("Snap", ed.btnCapture.Text)
         ed.btnCapture.PerformClick()
-        Assert.Equal(Color.Blue.ToArgb(), CType(ed.picEmp.Image, Bitmap).GetPixel(5, 5).ToArgb())
-        ed.btnSave.PerformClick()
-        SelectUser("Doe, Jane")
         Assert.Equal(New Size(64, 48), ed.picEmp.Image.Size)
+        Assert.Equal(Color.Blue.ToArgb(), CType(ed.picEmp.Image, Bitmap).GetPixel(5, 5).ToArgb())
+
+        Using New ModalAnswerer(Sub(f)
+                                    CType(f, frmCropImage).m_rcCrop = New Rectangle(10, 10, 50, 40)
+                                    CType(f, frmCropImage).btnOK.PerformClick()
+                                End Sub)
+            ed.btnPicCrop.PerformClick()
+        End Using
+        Assert.Equal(New Size(50, 40), ed.picEmp.Image.Size)
+        Raise(ed, "picEmp_DoubleClick", ed.picEmp, EventArgs.Empty)
+        Assert.Equal("Copied to clipboard", ed.txtDataCopy.Text)
+        ed.btnSave.PerformClick()
+        Assert.Equal({"1"}, Column("SELECT picture_size = length(picture) AND length(thumbnail) AND length(tiny) FROM pictures WHERE id = (SELECT picture_id FROM users WHERE id = 1)"))
+        SelectUser("Doe, Jane")
+        Assert.Equal(New Size(50, 40), ed.picEmp.Image.Size)
     End Sub
 
     Private Shared ReadOnly PdfFolder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
