@@ -276,6 +276,9 @@ Partial Public Class frmEnroll
         If My.Settings.LastAccessGroupAdded > 0 Then
             SetComboBaseDataEntry(cboAccessGroup, My.Settings.LastAccessGroupAdded)
         End If
+        ' The profile is chosen while loading, which its SelectedIndexChanged ignores, so its UDF
+        ' fields are shown here.
+        ShowOrHideUDFControlsByUserProfile(ItemWithID.GetComboIDValue(cboUserProfiles, Nothing))
 
         m_bLoadingRecord = False
         ' A new record is unsaved from the start, so the host is told it is dirty even though no
@@ -322,12 +325,14 @@ Partial Public Class frmEnroll
             End If
 
             DeleteUser(sErr)
-            ' The deleted id is reported before the fields are cleared. ClearFields runs with the
-            ' loading flag set so clearing is not seen as an edit.
-            RaiseEvent UserDeleted(m_SelectedUserData.id)
+            ' The fields are cleared before the deletion is reported, because the host then loads
+            ' the user it selects. ClearFields runs with the loading flag set so clearing is not
+            ' seen as an edit.
+            Dim iDeletedID As Integer = m_SelectedUserData.id
             m_bLoadingRecord = True
             ClearFields()
             m_bLoadingRecord = False
+            RaiseEvent UserDeleted(iDeletedID)
         End If
     End Sub
 
@@ -335,16 +340,20 @@ Partial Public Class frmEnroll
     Private Sub btnSave_Click(sender As Object, e As EventArgs) Handles btnSave.Click
         Dim bRet As Boolean = SaveUser()
         If bRet Then
-            ' The mode is read before ClearFields, so add and update are reported according to how
-            ' this save began. Updates also pass the display name as "last_name, first_name".
+            ' An add clears the fields and is then reported, so the host loads the new user it
+            ' selects. An update is reported with the display name as "last_name, first_name";
+            ' the host keeps that user selected, so it is loaded again here.
             If m_uiModeCurrent = UI_MODES.ADDING Then
-                RaiseEvent UserAdded(m_SelectedUserData.id)
+                Dim iAddedID As Integer = m_SelectedUserData.id
+                m_bLoadingRecord = True
+                ClearFields()
+                UpdateUIForMode(UI_MODES.SELECTING)
+                m_bLoadingRecord = False
+                RaiseEvent UserAdded(iAddedID)
             Else
                 RaiseEvent UserUpdated(m_SelectedUserData.id, m_SelectedUserData.last_name & ", " & m_SelectedUserData.first_name)
+                LoadUserRecord(m_SelectedUserData.id)
             End If
-            m_bLoadingRecord = True
-            ClearFields()
-            m_bLoadingRecord = False
         End If
     End Sub
 

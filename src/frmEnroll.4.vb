@@ -469,18 +469,21 @@ Partial Public Class frmEnroll
 
     Private Sub dgvBadges_CellValueChanged(sender As Object, e As DataGridViewCellEventArgs) Handles dgvBadges.CellValueChanged
         If m_bAllowUpdateBadge Then
-            ' The whole block runs only while the record is clean and no load is in progress, and
-            ' that includes queuing the row.
+            ' The mode and dirty flag change only on the first edit after a load, but every change
+            ' outside a load queues its row. The row's earlier entry is replaced, so a new badge is
+            ' added once.
             If Not (m_bLoadingRecord Or m_bRecordDirty) Then
                 If m_uiModeCurrent = UI_MODES.SELECTING Then UpdateUIForMode(UI_MODES.UPDATING)
                 m_bRecordDirty = True
                 RaiseEvent RecordDirty(True)
+            End If
 
-                If e.RowIndex <> -1 Then
-                    Dim badgeData As BadgeData = GetBadgeDataFromRow(e.RowIndex)
-                    badgeData.user_id = m_SelectedUserData.id
-                    m_lBadgeDataToEdit.Add(badgeData)
-                End If
+            If Not m_bLoadingRecord AndAlso e.RowIndex <> -1 Then
+                Dim badgeData As BadgeData = GetBadgeDataFromRow(e.RowIndex)
+                badgeData.user_id = m_SelectedUserData.id
+                m_lBadgeDataToEdit.Remove(dgvBadges.Rows(e.RowIndex).Tag)
+                dgvBadges.Rows(e.RowIndex).Tag = badgeData
+                m_lBadgeDataToEdit.Add(badgeData)
             End If
         End If
     End Sub

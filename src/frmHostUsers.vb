@@ -377,6 +377,7 @@ Public Class frmHostUsers : Inherits WeifenLuo.WinFormsUI.Docking.DockContent
         If m_sLastFilter.Trim <> txtSearch.Text.Trim And Not (txtSearch.Text.ToLower = "search" And m_sLastFilter = "") Then
             m_iCurrentPage = 0
         End If
+        m_sLastFilter = txtSearch.Text
         Dim serr As String = ""
         Dim lUsers As List(Of UserData) = Nothing
         Dim iTotalRecords As Integer = 0

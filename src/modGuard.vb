@@ -756,12 +756,14 @@ Module modGuard
         ' DockPanelSuite refuses end-user docking under Mono, so there it stays off.
         g_frmMDIHost.DockPanel1.AllowEndUserDocking = Not LoggedInUser.IsLayoutLocked AndAlso Not Win32Helper.IsRunningOnMono
 
-        If Not g_frmMDIHost.Visible Then g_frmMDIHost.Show()
-        g_frmMDIHost.BringToFront()
-
+        ' The startup page is docked before the window is first shown, as a restored layout is;
+        ' docked into the window just shown, the editor's anchored fields are laid out wrong.
         If loadFirstScreen Then
             ShowForm(CType(LoggedInUser.GetStartupPage, GUARD_PAGES))
         End If
+
+        If Not g_frmMDIHost.Visible Then g_frmMDIHost.Show()
+        g_frmMDIHost.BringToFront()
 
         UpdateServiceStatus(True, modXPEDataTypes.CONNECTION_STATUS.CONNECTED, "")
     End Sub

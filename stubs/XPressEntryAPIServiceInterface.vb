@@ -314,6 +314,11 @@ Namespace XPressEntryAPIServiceInterface
         Public Function UpdateOrCreateDataObject(obj As BaseData, ByRef sErr As String) As Boolean Implements IXPressEntryAPI.UpdateOrCreateDataObject
             Try
                 CheckConnection()
+                ' A user's value for a UDF sent without its row id updates the value stored for them.
+                Dim udfValue = TryCast(obj, UsersUDFsData)
+                If udfValue IsNot Nothing AndAlso udfValue.id < 1 Then
+                    udfValue.id = Rows(GetType(UsersUDFsData), "user_id = @p0 AND udf_id = @p1 AND deleted_at IS NULL", udfValue.user_id, udfValue.udf_id).Select(Function(r) r.id).DefaultIfEmpty(-1).First()
+                End If
                 XPEDatabase.Save(obj)
                 Dim login = TryCast(obj, LoginData)
                 If login IsNot Nothing AndAlso login.update_password Then

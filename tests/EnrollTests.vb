@@ -129,6 +129,7 @@ Public Class EnrollTests
         OpenEnroll("UPDATE users SET telephone = '555-0100', picture_id = 1 WHERE id = 1;" &
                    "INSERT INTO users_udfs (udf_id, user_id, value, status) VALUES (2, 1, 'Red van', 'Parked');")
         XPEDatabase.Exec("INSERT INTO pictures (picture) VALUES (@p0)", Png(40, 30, Color.Red))
+        Assert.True(ed.txtFirstName.Right < ed.txtMI.Left)
         SelectUser("Doe, Jane")
         Assert.Equal({"Jane", "Doe", "Acme", "E100", "Staff", "555-0100"},
                      {ed.txtFirstName.Text, ed.txtLastName.Text, ed.cboCompany.Text, ed.txtEmployeeNo.Text, ed.cboUserProfiles.Text, ed.txtPhone.Text})
@@ -149,9 +150,12 @@ Public Class EnrollTests
             .LastAccessGroupAdded = 1
         End With
         OpenEnroll("UPDATE settings SET AutoIncrementBadge = 1, IDefaultBadgeType = 1;")
+        SelectUser("Doe, Jane")
         ed.btnAdd.PerformClick()
         Assert.Equal({"1002", "Prox", "Contractor", "Globex", "All doors", "ADDING USER"},
                      {ed.txtBadgeNumber.Text, ed.cboBadgeType.Text, ed.cboUserProfiles.Text, ed.cboCompany.Text, ed.cboAccessGroup.Text, ed.lblInstruction.Text})
+        ed.tcEnroll.SelectedTab = ed.tabMisc
+        Assert.True(Udf("Induction").Visible)
         ed.txtFirstName.Text = "Amy"
         ed.txtLastName.Text = "Zulu"
         ed.clbZones.SetItemChecked(1, True)
@@ -167,6 +171,7 @@ Public Class EnrollTests
         Assert.Equal({"2"}, Column("SELECT zone_id FROM user_zones WHERE user_id = @p0", u("id")))
         Assert.Equal({"0", "Bike"}, Column("SELECT value FROM users_udfs WHERE user_id = @p0 ORDER BY udf_id", u("id")))
         Assert.Equal("Zulu, Amy", host.lstRecords.SelectedItem.ToString())
+        Assert.Equal({"Amy", "SELECTING USER"}, {ed.txtFirstName.Text, ed.lblInstruction.Text})
     End Sub
 
     <Fact>
@@ -177,7 +182,7 @@ Public Class EnrollTests
         ed.btnSave.PerformClick()
         Assert.Equal({"Dough"}, Column("SELECT last_name FROM users WHERE id = 1"))
         Assert.Equal({"Brown, Al", "Dough, Jane"}, Names())
-        SelectUser("Dough, Jane")
+        Assert.Equal({"Dough", "SELECTING USER"}, {ed.txtLastName.Text, ed.lblInstruction.Text})
         ed.txtFirstName.Text = "Janet"
         ed.btnCancel.PerformClick()
         Assert.Equal({"Jane", "SELECTING USER"}, {ed.txtFirstName.Text, ed.lblInstruction.Text})
@@ -191,7 +196,7 @@ Public Class EnrollTests
         Using answers As New ModalAnswerer(ModalAnswerer.Reply(DialogResult.Yes), ModalAnswerer.Reply(DialogResult.No))
             SelectUser("Doe, Jane")
             ed.btnDelete.PerformClick()
-            SelectUser("Brown, Al")
+            Assert.Equal({"Al", "SELECTING USER"}, {ed.txtFirstName.Text, ed.lblInstruction.Text})
             ed.btnDelete.PerformClick()
             Assert.Equal({"This record has dependent records. Are you sure you want to delete it?", "Are you sure you would like to delete this user?"}, answers.Texts)
         End Using
@@ -203,17 +208,23 @@ Public Class EnrollTests
     <Fact>
     Public Sub J14_BadgesAddedRemovedOrEditedInTheGridAreSavedWithTheUser()
         OpenEnroll("INSERT INTO badges (badge_no, user_id) VALUES ('1002', 1);")
-        AddBadgeAndSave("Doe, Jane", "2002")
-        Assert.Equal({"1 42"}, Column("SELECT user_id || ' ' || facility_code FROM badges WHERE badge_no = '2002'"))
         SelectUser("Doe, Jane")
+        Using New ModalAnswerer(AddBadgeAnswer("2002"), AddBadgeAnswer("2003"))
+            ed.btnAddUserBadge.PerformClick()
+            ed.btnAddUserBadge.PerformClick()
+        End Using
+        ed.dgvBadges.Rows(3).Cells("colBDF1").Value = "Temp"
+        ed.btnSave.PerformClick()
+        Assert.Equal({"2002 1 42 ", "2003 1 42 Temp"}, Column("SELECT badge_no || ' ' || user_id || ' ' || facility_code || ' ' || IFNULL(badge_field_data_1, '') FROM badges WHERE badge_no > '2' ORDER BY id"))
         ed.dgvBadges.Rows(0).Cells("colBDF1").Value = "Sales"
+        ed.dgvBadges.Rows(1).Cells("colBDF1").Value = "Ops"
         ed.dgvBadges.CurrentCell = ed.dgvBadges.Rows(2).Cells("colBadges")
         Using New ModalAnswerer(ModalAnswerer.Reply(DialogResult.Yes))
             ed.btnRemoveUserBadge.PerformClick()
         End Using
-        Assert.Equal(2, ed.dgvBadges.Rows.Count)
+        Assert.Equal(3, ed.dgvBadges.Rows.Count)
         ed.btnSave.PerformClick()
-        Assert.Equal({"1001 Sales", "1002 "}, Column("SELECT badge_no || ' ' || IFNULL(badge_field_data_1, '') FROM badges WHERE deleted_at IS NULL ORDER BY id"))
+        Assert.Equal({"1001 Sales", "1002 Ops", "2003 Temp"}, Column("SELECT badge_no || ' ' || IFNULL(badge_field_data_1, '') FROM badges WHERE deleted_at IS NULL ORDER BY id"))
     End Sub
 
     <Fact>
@@ -338,6 +349,9 @@ Public Class EnrollTests
         SelectUser("Brown, Al")
         Assert.True(CType(Udf("Escort").Controls(0), CheckBox).Checked)
         Assert.Equal({"Parked", "Red van", "2024-05-06"}, Udf("Vehicle").Controls.OfType(Of TextBox).Concat(Udf("Induction").Controls.OfType(Of TextBox)).Select(Function(t) t.Text))
+        ed.txtPhone.Text = "555"
+        ed.btnSave.PerformClick()
+        Assert.Equal({"Red van"}, Column("SELECT value FROM users_udfs WHERE user_id = 2 AND udf_id = 2"))
         SelectUser("Doe, Jane")
         Assert.False(CType(Udf("Escort").Controls(0), CheckBox).Checked)
         ed.txtPhone.Text = "555"
@@ -399,7 +413,11 @@ Public Class EnrollTests
         host.ToolStripTextBoxCurrentRecord.Text = "1500"
         Raise(host, "ToolStripTextBoxCurrentRecord_KeyUp", host, New KeyEventArgs(Keys.Enter))
         Assert.Equal("1001 to 2000 of 2502 L0999, F999", nav())
-        host.ToolStripNavFirst.PerformClick()
+        host.txtSearch.Text = "F"
+        host.btnSearchGo.PerformClick()
+        host.ToolStripNavNext.PerformClick()
+        Assert.Equal("1001 to 2000 of 2500 L1001, F1001", nav())
+        host.btnSearchClr.PerformClick()
         AddUser("Amy", "Zulu")
         Assert.Equal("2001 to 2503 of 2503 L1999, F1999", nav())
         Assert.Equal("Zulu, Amy", host.lstRecords.SelectedItem.ToString())
