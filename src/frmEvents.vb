@@ -59,6 +59,9 @@ Namespace Global.XPressEntryForms
             For Each ev In m_Api.GetRows(Of EventData)("1 = 1")
                 lvEvents.Items.Add(New ListViewItem({ev.name, ev.timestamp?.ToLocalTime().ToString()}) With {.Tag = ev}).Selected = ev.id = iID
             Next
+            ' Mono's Clear raises no SelectedIndexChanged, so the activity of an event no longer selected
+            ' is cleared here.
+            If SelectedEventID() = -1 Then lvActivity.Items.Clear()
         End Sub
 
         Private Sub lvEvents_SelectedIndexChanged(sender As Object, e As EventArgs) Handles lvEvents.SelectedIndexChanged

@@ -60,17 +60,26 @@ Public Class frmMDIHost
         Dim asLines = smsg.Replace(vbCr, "").Split(CChar(vbLf))
         Dim iLine = 0
         Try
-            Using doc As New Printing.PrintDocument With {.DocumentName = asLines(0)}, fnt As New Font(FontFamily.GenericMonospace, 10)
+            Using doc As New Printing.PrintDocument With {.DocumentName = asLines(0)}, fnt10 As New Font(FontFamily.GenericMonospace, 10)
+                Dim fnt = fnt10
                 AddHandler doc.PrintPage, Sub(sender, e)
-                                              Dim y = e.MarginBounds.Top
-                                              While iLine < asLines.Length AndAlso y + fnt.Height <= e.MarginBounds.Bottom
-                                                  e.Graphics.DrawString(asLines(iLine), fnt, Brushes.Black, e.MarginBounds.Left, y)
-                                                  y += fnt.Height
+                                              ' Drawn in points: in hundredths of an inch, Mono draws text larger than it
+                                              ' measures it. The margins are converted, and the font shrinks until the widest
+                                              ' line fits between them.
+                                              e.Graphics.PageUnit = GraphicsUnit.Point
+                                              Dim rcMargins As New RectangleF(e.MarginBounds.X * 0.72F, e.MarginBounds.Y * 0.72F, e.MarginBounds.Width * 0.72F, e.MarginBounds.Height * 0.72F)
+                                              Dim sngWidest = asLines.Max(Function(s) e.Graphics.MeasureString(s, fnt).Width)
+                                              If sngWidest > rcMargins.Width Then fnt = New Font(fnt.FontFamily, fnt.Size * rcMargins.Width / sngWidest)
+                                              Dim y = rcMargins.Top
+                                              While iLine < asLines.Length AndAlso y + fnt.GetHeight(e.Graphics) <= rcMargins.Bottom
+                                                  e.Graphics.DrawString(asLines(iLine), fnt, Brushes.Black, rcMargins.Left, y)
+                                                  y += fnt.GetHeight(e.Graphics)
                                                   iLine += 1
                                               End While
                                               e.HasMorePages = iLine < asLines.Length
                                           End Sub
                 doc.Print()
+                If fnt IsNot fnt10 Then fnt.Dispose()
             End Using
         Catch ex As Exception
             ShowErrorMessage("Could not print the report: " & ex.Message)

@@ -366,7 +366,12 @@ Module modGuard
                 pg = MakeSurePageGlobalsAreCreated(GUARD_PAGES.EVENTS)
             End If
         ElseIf persistString.StartsWith(prefix & ".frmGuard") Then
-            If (bAllEnabled OrElse lsEnabled.Contains(GUARD_PAGES.GUARD)) Then
+            ' Visitor and Issue Badges share frmGuard; its persist string ends with its editor.
+            If persistString.EndsWith("frmEnroll") Then
+                If (bAllEnabled OrElse lsEnabled.Contains(GUARD_PAGES.ISSUE_BADGES)) Then
+                    pg = MakeSurePageGlobalsAreCreated(GUARD_PAGES.ISSUE_BADGES)
+                End If
+            ElseIf (bAllEnabled OrElse lsEnabled.Contains(GUARD_PAGES.GUARD)) Then
                 pg = MakeSurePageGlobalsAreCreated(GUARD_PAGES.GUARD)
             End If
         ElseIf persistString.StartsWith(prefix & ".frmMuster") Then

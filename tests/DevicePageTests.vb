@@ -78,7 +78,7 @@ Public Class DevicePageTests
 
     <Fact>
     Public Sub J26_OccupancyFollowsZoneChangesAndChangedRowsAndItsReportArrivesAsAPdf()
-        env.Sql("INSERT INTO users (first_name, last_name, current_zone_id, current_zone_timestamp) VALUES ('Ann', 'Adams', 1, '2024-05-01 08:00:00'), ('Bob', 'Brown', 2, '2024-05-01 09:00:00')")
+        env.Sql("INSERT INTO users (first_name, last_name, current_zone_id, current_zone_timestamp, last_seen_timestamp) VALUES ('Ann', 'Adams', 1, '2024-05-01 08:00:00', '2024-05-01 08:00:00'), ('Bob', 'Brown', 2, '2024-05-01 09:00:00', '2024-05-01 10:30:00')")
         Dim frm = CType(Open(GUARD_PAGES.OCCUPANCY), frmOccupancy)
         env.Sql("UPDATE users SET current_zone_id = 1, current_zone_timestamp = '2024-05-01 10:00:00' WHERE id = 2")
         Poll()
@@ -96,13 +96,19 @@ Public Class DevicePageTests
         Assert.Contains("All zones: 1 occupant(s)", sReport)
         Assert.Contains("Brown, Bob", sReport)
         Assert.False(g_frmMDIHost.pnlError.Visible, g_frmMDIHost.rtbErrorMessage.Text)
-        Dim bArrived = False
+        Dim sText = ""
         For i = 1 To 100
-            bArrived = Directory.Exists(sDir) AndAlso Directory.GetFiles(sDir, "*.pdf").Any(Function(f) File.GetLastWriteTime(f) >= dStart)
-            If bArrived Then Exit For
+            Dim sPdf = If(Directory.Exists(sDir), Directory.GetFiles(sDir, "*.pdf").FirstOrDefault(Function(f) File.GetLastWriteTime(f) >= dStart), Nothing)
+            If sPdf IsNot Nothing Then
+                Using p = Process.Start(New ProcessStartInfo("pdftotext", """" & sPdf & """ -") With {.RedirectStandardOutput = True, .UseShellExecute = False})
+                    sText = p.StandardOutput.ReadToEnd()
+                End Using
+            End If
+            If sText.Contains("Occupancy Report") Then Exit For
             Threading.Thread.Sleep(200)
         Next
-        Assert.True(bArrived, "no PDF in " & sDir)
+        ' The last column, Last Seen, is whole on the page.
+        Assert.Contains(frm.lvOccupants.Items(0).SubItems(3).Text, sText)
     End Sub
 
     <Fact>

@@ -93,6 +93,8 @@ Public Class MainWindowTests
     Public Sub J6_TheLayoutComesBackAtTheNextSignInAndALockedOneCannotBeChanged()
         env.LogIn("admin", "Secret1!")
         ClickMenu("Activity")
+        ClickMenu("Visitor")
+        ClickMenu("Issue Badges")
         Using New ModalAnswerer(ModalAnswerer.Reply(DialogResult.No), ModalAnswerer.Reply(DialogResult.Yes))
             g_frmMDIHost.Close()
         End Using
@@ -100,9 +102,14 @@ Public Class MainWindowTests
 
         env.Sql("UPDATE logins SET layout_locked = 1")
         g_frmLogin.txtPassword.Text = "Secret1!"
-        g_frmLogin.btnLogin.PerformClick()
-        Assert.Equal({"frmActivity", "frmHostUsers"}, PageTypes())
-        Assert.IsType(Of frmEnroll)(CType(modGuard.GetExistingForm(GUARD_PAGES.HOSTED_ENROLL), frmHostUsers).GetChildForm())
+        Using answers As New ModalAnswerer()
+            g_frmLogin.btnLogin.PerformClick()
+            Assert.Empty(answers.Texts)
+        End Using
+        Assert.Equal({"frmActivity", "frmGuard", "frmGuard", "frmHostUsers"}, PageTypes())
+        Dim hosted = Function(gp As GUARD_PAGES) CType(modGuard.GetExistingForm(gp), frmHostUsers)
+        Assert.Equal({"Enroll frmEnroll", "Visitor frmVisitor", "Issue Badges frmEnroll"}, {GUARD_PAGES.HOSTED_ENROLL, GUARD_PAGES.GUARD, GUARD_PAGES.ISSUE_BADGES}.Select(
+                     Function(gp) hosted(gp).Text & " " & hosted(gp).GetChildForm().GetType().Name))
         For Each dc As DockContent In g_frmMDIHost.DockPanel1.Contents
             Assert.False(dc.CloseButton)
             Assert.False(dc.CloseButtonVisible)

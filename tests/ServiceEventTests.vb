@@ -64,6 +64,10 @@ Public Class ServiceEventTests
         Assert.Equal({"Fire drill north"}, frm.lvEvents.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray())
         Assert.True(frm.lvEvents.Items(0).Selected)
         Assert.Equal({"Doe, Jane|Yard|Mustered"}, Rows(frm.lvActivity))
+        env.Sql("UPDATE events SET deleted_at = datetime('now') WHERE id = 1")
+        Poll()
+        Assert.Empty(frm.lvEvents.Items)
+        Assert.Empty(Rows(frm.lvActivity))
     End Sub
 
     <Fact>
