@@ -133,10 +133,11 @@ Partial Public Class frmEnroll
         cboCompany.Items.Clear()
 
         'Get zones for the zones section.
+        sErr = ""
         Try
-            ' Any exception here is swallowed. Lists not yet fetched keep their initial values:
-            ' Nothing for profiles, companies and access groups, and an empty list for badge
-            ' types. That is why each list is null-checked before use.
+            ' An exception or a failed call is shown once the lists are read. Lists not yet fetched
+            ' keep their initial values: Nothing for profiles, companies and access groups, and an
+            ' empty list for badge types. That is why each list is null-checked before use.
             lst = g_cXPEAPIService.FindDataObjects(ApplicationDataTypes.SUBSET_READER_AND_DOOR,
                                                        " deleted_at IS NULL ",
                                                      -1, -1, "name asc", sErr, "")
@@ -154,8 +155,9 @@ Partial Public Class frmEnroll
                                                  -1, -1, "name asc", sErr, "")
 
         Catch ex As Exception
-
+            sErr = ex.Message
         End Try
+        If sErr <> "" Then MsgBox(sErr)
         If lst IsNot Nothing Then
             ' Every item must be a ZoneData. This loop is outside the Try, so a different type
             ' would throw here.
@@ -314,17 +316,22 @@ Partial Public Class frmEnroll
             sErr = "Are you sure you would like to delete this user?"
         End If
         If MsgBox(sErr, MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
+            sErr = ""
             If Not lBadgesWithSameUserIdToDelete Is Nothing AndAlso lBadgesWithSameUserIdToDelete.Count > 0 Then
                 'All the single badge records need to be deleted
                 For Each dataBadge As BadgeData In lBadgesWithSameUserIdToDelete
                     Dim ibadge As Integer = dataBadge.id
                     Dim sErr2 As String = ""
-                    DeleteBadge(ibadge, sErr2)
+                    If Not DeleteBadge(ibadge, sErr2) Then sErr = sErr2
 
                 Next
             End If
 
-            DeleteUser(sErr)
+            ' A user whose badges or record the service did not delete stays as it is.
+            If sErr <> "" OrElse Not DeleteUser(sErr) Then
+                MsgBox("Failed to delete user: " & sErr)
+                Exit Sub
+            End If
             ' The fields are cleared before the deletion is reported, because the host then loads
             ' the user it selects. ClearFields runs with the loading flag set so clearing is not
             ' seen as an edit.
@@ -413,6 +420,7 @@ Partial Public Class frmEnroll
                     Try
                         setImageIntoPicRect(bmpImage, picEmp, m_picEmpRect)
                         m_bImageChanged = True
+                        RecordIsDirty()
                     Catch exen As Exception
                         ' On failure the box is only repainted, and m_bImageChanged stays as it
                         ' was.
@@ -459,7 +467,7 @@ Partial Public Class frmEnroll
     Private Sub SelectExistingImageToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles SelectExistingImageToolStripMenuItem.Click
 
         Dim openFD As New OpenFileDialog
-        openFD.InitialDirectory = CStr(39)
+        openFD.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.MyPictures)
         Dim result As DialogResult = openFD.ShowDialog()
 
         If result = DialogResult.OK Then

@@ -103,8 +103,8 @@ Partial Public Class frmEnroll
                     End If
 
                     Dim iRow As Integer = dgvBadges.Rows.Count - 1
-                    dgvBadges.Rows(iRow).Cells("colActivatedDate").Value = NullToDate(badgeToAddToUser.activation_date).ToShortDateString()
-                    dgvBadges.Rows(iRow).Cells("colExpiredDate").Value = NullToDate(badgeToAddToUser.expiration_date).ToShortDateString()
+                    dgvBadges.Rows(iRow).Cells("colActivatedDate").Value = sActDate
+                    dgvBadges.Rows(iRow).Cells("colExpiredDate").Value = sExpDate
                     dgvBadges.Rows(iRow).Cells("colInvalid").Value = badgeToAddToUser.invalid
                     dgvBadges.Rows(iRow).Cells("colFacilityCode").Value = badgeToAddToUser.facility_code
                     dgvBadges.Rows(iRow).Cells("colBadgeType").Value = badgeToAddToUser.badge_type_id

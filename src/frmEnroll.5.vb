@@ -198,8 +198,15 @@ Partial Public Class frmEnroll
         Try
             bSuccess = g_cXPEAPIService.UpdateOrCreateDataObject(m_SelectedUserData, sErr)
         Catch Exception As Exception
+            sErr = Exception.Message
+            bSuccess = False
             UpdateServiceStatus(False, CONNECTION_STATUS.ERR_OTHER, sErr)
         End Try
+        ' Nothing else is saved against a user that the service did not save.
+        If Not bSuccess Then
+            MsgBox("Failed to Save User: " & sErr)
+            Return False
+        End If
 
         bSuccess = SaveUDFValues(m_SelectedUserData.id, sErr)
         Dim pData As PictureData = Nothing
@@ -264,28 +271,32 @@ Partial Public Class frmEnroll
             End If
 
         Else 'Updating
-            ' The pending edit and removal lists are filled elsewhere. They are cleared after one
-            ' attempt whether or not it worked, so failed items are not tried again on the next
-            ' save.
+            ' The pending edit and removal lists are filled elsewhere. Only the items that were
+            ' saved leave them, so failed items are tried again on the next save.
             If m_lBadgeDataToEdit.Count > 0 Then
                 Dim sErrBadge As String = ""
-                For Each freshBadge In m_lBadgeDataToEdit
-                    bSuccess = UpdateBadge(freshBadge, sErrBadge)
-                    If Not bSuccess Then sErr &= "Failed to update badge " & freshBadge.badge_no & " " & sErrBadge & vbCrLf
+                For Each freshBadge In m_lBadgeDataToEdit.ToList()
+                    If UpdateBadge(freshBadge, sErrBadge) Then
+                        m_lBadgeDataToEdit.Remove(freshBadge)
+                    Else
+                        bSuccess = False
+                        sErr &= "Failed to update badge " & freshBadge.badge_no & " " & sErrBadge & vbCrLf
+                    End If
                 Next
-                m_lBadgeDataToEdit.Clear()
 
             End If
             If m_liBadgesToRemove.Count > 0 Then
-                For Each iBadgeID In m_liBadgesToRemove
-                    bSuccess = DeleteBadge(iBadgeID, sErr)
-                    If Not bSuccess Then
+                For Each iBadgeID In m_liBadgesToRemove.ToList()
+                    If DeleteBadge(iBadgeID, sErr) Then
+                        m_liBadgesToRemove.Remove(iBadgeID)
+                    Else
+                        bSuccess = False
                         sErr &= "Failed to delete badge."
                     End If
                 Next
-                m_liBadgesToRemove.Clear()
             End If
         End If
+        If Not bSuccess Then MsgBox("Failed to Save User: " & sErr)
         Return bSuccess
     End Function
 
@@ -307,7 +318,7 @@ Partial Public Class frmEnroll
         If String.IsNullOrEmpty(bData.badge_no) Then Return True
         Try
             bData = g_cXPEAPIService.CreateDataObject(ApplicationDataTypes.BADGES, bData, sErr)
-            Return True
+            Return bData IsNot Nothing
         Catch ex As Exception
             sErr = ex.Message
             Return False
@@ -373,7 +384,7 @@ Partial Public Class frmEnroll
                 Return False
             End Try
         End If
-        Return True
+        Return bSuccess
 
     End Function
 
@@ -404,7 +415,7 @@ Partial Public Class frmEnroll
             sErr = ex.Message
             Return False
         End Try
-        Return True
+        Return bSuccess
     End Function
 
     ''' <summary>
@@ -429,13 +440,13 @@ Partial Public Class frmEnroll
             tzTemp.zone_id = zData.id
             tzTemp.user_id = m_SelectedUserData.id
             Try
-                bSuccess = g_cXPEAPIService.UpdateOrCreateDataObject(tzTemp, sErr)
+                If Not g_cXPEAPIService.UpdateOrCreateDataObject(tzTemp, sErr) Then bSuccess = False
             Catch ex As Exception
                 sErr = ex.Message
                 Return False
             End Try
         Next
-        Return True
+        Return bSuccess
     End Function
 
 #End Region
@@ -459,9 +470,9 @@ Partial Public Class frmEnroll
             If bSuccess Then 'If First Name isn't set, no need to configure focus based on last name.
 
                 SetFocusToTextBox(txtLastName)
-                sErr &= "Last Name Empty" & vbCrLf
-                bSuccess = False
             End If
+            sErr &= "Last Name Empty" & vbCrLf
+            bSuccess = False
         End If
         If Not VerifyGoodBadgeData(txtBadgeNumber.Text, sErr) Then
             bSuccess = False
@@ -492,8 +503,13 @@ Partial Public Class frmEnroll
 #Region "Video/Pictures"
     ' This method is called by the camera on each new frame.
     Private Sub VideoSource_NewFrame(ByVal sender As Object, ByVal eventargs As NewFrameEventArgs)
-        ' Assign the new image to the PictureBox.
-        picVideoPreview.Image = CType(eventargs.Frame.Clone(), Bitmap)
+        ' Assign the new image to the PictureBox on its own thread, and release the frame it replaces.
+        Dim bmFrame = CType(eventargs.Frame.Clone(), Bitmap)
+        picVideoPreview.BeginInvoke(Sub()
+                                        Dim bmOld = picVideoPreview.Image
+                                        picVideoPreview.Image = bmFrame
+                                        If bmOld IsNot Nothing Then bmOld.Dispose()
+                                    End Sub)
     End Sub
 
     ''' <summary>
@@ -519,7 +535,8 @@ Partial Public Class frmEnroll
             picVideoPreview.Invalidate()
 
         Catch ex As Exception
-
+            StopVideo()
+            MsgBox("Failed to Snap picture: " & ex.Message)
         End Try
     End Sub
 

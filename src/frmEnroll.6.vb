@@ -31,6 +31,7 @@ Partial Public Class frmEnroll
             Dim ctr As Control = flpUDF.Controls.Item(loop_index)
             If ctr.Tag Is Nothing OrElse Not TypeOf (ctr.Tag) Is String OrElse ctr.Tag <> "clone" Then
                 flpUDF.Controls.RemoveAt(loop_index)
+                ctr.Dispose()
             End If
         Next
         If m_lstUDFs IsNot Nothing Then
@@ -61,6 +62,7 @@ Partial Public Class frmEnroll
                         ' is built at this same index so the field keeps its place in the flow.
                         udfIndexToBeRemovedIfNeeded = loop_index
                         flpUDF.Controls.RemoveAt(loop_index)
+                        ctr.Dispose()
                     ElseIf existingUdf.name <> udf.name Then
                         'so udf type is the same but the name is different, update based on type
                         If udf.udf_type = UDFData.UDFTypes.BOOL Then
@@ -74,6 +76,8 @@ Partial Public Class frmEnroll
                                     Exit For
                                 End If
                             Next
+                        ElseIf udf.udf_type = UDFData.UDFTypes.TEXT Then
+                            ctr.Controls("lblTextBoxClone").Text = udf.name
                         End If
                     End If
 
@@ -173,10 +177,10 @@ Partial Public Class frmEnroll
         For Each udfctrl As Control In flpUDF.Controls
             If TypeOf (udfctrl.Tag) Is String Then Continue For
             Dim existingUdf As UDFData = udfctrl.Tag
-            ' The stored row IDs in the checkbox and date box Tags belong to the person being
-            ' cleared; left there, the next person's save would take over that person's rows.
+            ' The stored row IDs in the checkbox, date box and text field name Tags belong to the
+            ' person being cleared; left there, the next person's save would take over that person's rows.
             For Each c As Control In udfctrl.Controls
-                If TypeOf c Is CheckBox OrElse existingUdf.udf_type = UDFData.UDFTypes.TIMESTAMP Then c.Tag = Nothing
+                If TypeOf c Is CheckBox OrElse existingUdf.udf_type = UDFData.UDFTypes.TIMESTAMP OrElse c.Name = "lblTextBoxClone" Then c.Tag = Nothing
             Next
 
             If existingUdf.udf_type = UDFData.UDFTypes.BOOL Then
@@ -192,10 +196,10 @@ Partial Public Class frmEnroll
                         End If
                     Next
                 ElseIf existingUdf.udf_type = UDFData.UDFTypes.TIMESTAMP Then
+                    ' A date field is a text box that the calendar fills.
                     For Each subc As Control In udfctrl.Controls
-                        If TypeOf (subc) Is DateTimePicker Then
-                            Dim dtp = CType(subc, DateTimePicker)
-                            dtp.Value = Nothing
+                        If TypeOf (subc) Is TextBox Then
+                            subc.Text = ""
                             Exit For
                         End If
                     Next
@@ -239,6 +243,10 @@ Partial Public Class frmEnroll
                         curValue.status = subc.Text
                     End If
                 Next
+                ' The text boxes' Tags name them, so the stored row ID is kept in the name label's Tag.
+                If udfctrl.Controls("lblTextBoxClone").Tag IsNot Nothing Then
+                    curValue.ID = CInt(udfctrl.Controls("lblTextBoxClone").Tag)
+                End If
 
             ElseIf existingUdf.udf_type = UDFData.UDFTypes.TIMESTAMP Then
                 'Look for the text box for the value
@@ -254,8 +262,8 @@ Partial Public Class frmEnroll
             End If
 
             ' BOOL fields always give "1" or "0" and so are always sent. An empty text or date
-            ' field gives no entry at all.
-            If Not String.IsNullOrEmpty(curValue.value) Then lstUDFVals.Add(curValue)
+            ' field gives an entry only when it has a stored row, which the save then deletes.
+            If Not String.IsNullOrEmpty(curValue.value) OrElse curValue.ID > 0 Then lstUDFVals.Add(curValue)
         Next
         Return lstUDFVals
     End Function
@@ -351,7 +359,7 @@ Partial Public Class frmEnroll
                 Dim cb = CType(udfctrl.Controls.Item(0), CheckBox)
                 cb.Checked = udfValue.value.Trim = "1"
                 ' Row IDs are kept in Tags so GetUDFValues can copy them back into the saved
-                ' record. The TEXT branch below stores no ID.
+                ' record.
                 cb.Tag = udfValue.ID 'need to set the ID
             ElseIf existingUdf.udf_type = UDFData.UDFTypes.TEXT Then
                 'Look for the udf value and status
@@ -362,6 +370,7 @@ Partial Public Class frmEnroll
                         subc.Text = udfValue.value
                     End If
                 Next
+                udfctrl.Controls("lblTextBoxClone").Tag = udfValue.ID
             ElseIf existingUdf.udf_type = UDFData.UDFTypes.TIMESTAMP Then
                 For Each subc As Control In udfctrl.Controls
                     If TypeOf (subc) Is TextBox Then
@@ -392,16 +401,16 @@ Partial Public Class frmEnroll
         ' returns False. Values already sent are not undone here.
         Try
             For Each udfVal In lstUDFVals
+                ' A value the service refuses makes the save fail; the rest are still sent.
                 If String.IsNullOrEmpty(udfVal.value) AndAlso udfVal.ID > 0 Then
-                    DlgResp = g_cXPEAPIService.DeleteDataObject(ApplicationDataTypes.USER_UDFS, udfVal.ID, sErr)
+                    If Not g_cXPEAPIService.DeleteDataObject(ApplicationDataTypes.USER_UDFS, udfVal.ID, sErr) Then DlgResp = False
                 ElseIf String.IsNullOrEmpty(udfVal.value) Then
                     Continue For
                 Else
-                    DlgResp = g_cXPEAPIService.UpdateOrCreateDataObject(udfVal, sErr)
+                    If Not g_cXPEAPIService.UpdateOrCreateDataObject(udfVal, sErr) Then DlgResp = False
                 End If
             Next
 
-            DlgResp = True
         Catch ex As Exception
             sErr = ex.Message
             DlgResp = False
@@ -526,6 +535,7 @@ Partial Public Class frmEnroll
         ' The camera setup form gets the application settings object directly.
         Dim cfrm As frmCameraSetup = New frmCameraSetup(My.Settings)
         cfrm.ShowDialog()
+        cfrm.Dispose()
     End Sub
 #End Region
 

@@ -218,7 +218,7 @@ Public Class frmHostUsers : Inherits WeifenLuo.WinFormsUI.Docking.DockContent
 
     Private Sub ToolStripNavLast_Click(sender As Object, e As EventArgs) Handles ToolStripNavLast.Click
         ' This only flags a jump to the end. UpdatePagination turns any page above 999999 into the
-        ' last page after the fetch reports the total.
+        ' last page after the fetch reports the total, and LoadUserList fetches that page.
         m_iCurrentPage += 1000000
         LoadUserList()
         If lstRecords.Items.Count > 0 Then
@@ -388,11 +388,19 @@ Public Class frmHostUsers : Inherits WeifenLuo.WinFormsUI.Docking.DockContent
             Dim sFilter As String = BuildFilterString()
             lUsers = g_cXPEAPIService.GetUsers(ILIMIT, iOffset, iUserID, serr, sFilter, iTotalRecords, False)
         Catch ex As Exception
+            serr = ex.Message
             Ralvaria.Utilities.Logging.DatabaseLogger.AddToDatabaseLog(ex.Message, Ralvaria.Utilities.Logging.LOG_TYPE.ERROR, Ralvaria.Utilities.Logging.LOG_SOURCE.CLIENT)
         End Try
-        ' This runs even when the fetch threw. iTotalRecords then stays 0, so the toolbar is
+        If serr <> "" Then MsgBox("Error Loading Users: " & serr)
+        ' This runs even when the fetch failed. iTotalRecords then stays 0, so the toolbar is
         ' hidden and the list is emptied.
         UpdatePagination(iTotalRecords, ILIMIT)
+        ' Last, or a deletion that empties the final page, moves the page only once the count is
+        ' known, so the page it moves to is fetched now.
+        If m_iCurrentPage * ILIMIT <> iOffset Then
+            LoadUserList(iUserID)
+            Exit Sub
+        End If
         lstRecords.Items.Clear()
         If Not lUsers Is Nothing Then
             For Each uLoop As UserData In lUsers
@@ -413,8 +421,10 @@ Public Class frmHostUsers : Inherits WeifenLuo.WinFormsUI.Docking.DockContent
             Dim sFilter As String = BuildFilterString()
             lUsers = g_cXPEAPIService.GetUsersWithIncrement(iUserID, ILIMIT, m_iCurrentPage, sFilter, iTotalRecords, serr)
         Catch ex As Exception
+            serr = ex.Message
             Ralvaria.Utilities.Logging.DatabaseLogger.AddToDatabaseLog(ex.Message, Ralvaria.Utilities.Logging.LOG_TYPE.ERROR, Ralvaria.Utilities.Logging.LOG_SOURCE.CLIENT)
         End Try
+        If serr <> "" Then MsgBox("Error Loading Users: " & serr)
         UpdatePagination(iTotalRecords, ILIMIT)
         lstRecords.Items.Clear()
         If Not lUsers Is Nothing Then
@@ -447,7 +457,7 @@ Public Class frmHostUsers : Inherits WeifenLuo.WinFormsUI.Docking.DockContent
             ' Last sets the page past 999999, so the real last page is worked out here once the
             ' count is known. For 2500 records at 1000 a page, 2500 / 1000 + 1 = 3.5, and CInt
             ' rounds half to even, giving 4. The start row 4000 then exceeds the count, and the
-            ' block below moves it back to page 2.
+            ' block below moves it back to page 2, which LoadUserList then fetches.
             m_iCurrentPage = CInt(RecordCount / iLimit + 1)
         End If
 
@@ -456,7 +466,7 @@ Public Class frmHostUsers : Inherits WeifenLuo.WinFormsUI.Docking.DockContent
         Dim iUpperLimit As Long = (m_iCurrentPage + 1) * iLimit
         If iUpperLimit > RecordCount Then iUpperLimit = RecordCount
         Dim iStartRow As Integer = m_iCurrentPage * iLimit
-        If iStartRow > RecordCount Then 'in the event of deletion, the count of the total records and the last record count might coincide and 
+        If iStartRow >= RecordCount Then 'in the event of deletion, the count of the total records and the last record count might coincide and 
             'cause the app to try to fit 101 users in the 100 user page... this should put it back to the beginning of the last page...
             m_iCurrentPage = RecordCount \ iLimit - 1
             If RecordCount Mod iLimit > 0 Then m_iCurrentPage += 1 'this corrects the error that comes from the single page with less users

@@ -314,11 +314,6 @@ Namespace XPressEntryAPIServiceInterface
         Public Function UpdateOrCreateDataObject(obj As BaseData, ByRef sErr As String) As Boolean Implements IXPressEntryAPI.UpdateOrCreateDataObject
             Try
                 CheckConnection()
-                ' A user's value for a UDF sent without its row id updates the value stored for them.
-                Dim udfValue = TryCast(obj, UsersUDFsData)
-                If udfValue IsNot Nothing AndAlso udfValue.id < 1 Then
-                    udfValue.id = Rows(GetType(UsersUDFsData), "user_id = @p0 AND udf_id = @p1 AND deleted_at IS NULL", udfValue.user_id, udfValue.udf_id).Select(Function(r) r.id).DefaultIfEmpty(-1).First()
-                End If
                 XPEDatabase.Save(obj)
                 Dim login = TryCast(obj, LoginData)
                 If login IsNot Nothing AndAlso login.update_password Then
@@ -377,8 +372,6 @@ Namespace XPressEntryAPIServiceInterface
             Try
                 CheckConnection()
                 iTotalRecords = CInt(XPEDatabase.Query("SELECT COUNT(*)" & USER_FROM & UserFilter(sFilter)).Rows(0)(0))
-                ' An offset past the end (the page list's Last button) gives the last page.
-                If iOffset >= iTotalRecords AndAlso iTotalRecords > 0 AndAlso iLimit > 0 Then iOffset = ((iTotalRecords - 1) \ iLimit) * iLimit
                 Dim dt = XPEDatabase.Query("SELECT u.*" & USER_FROM & UserFilter(sFilter) & USER_ORDER & " LIMIT " & iLimit & " OFFSET " & Math.Max(iOffset, 0))
                 Return XPEDatabase.ToObjects(GetType(UserData), dt).Cast(Of UserData).ToList()
             Catch ex As Exception
