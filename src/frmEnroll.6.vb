@@ -196,10 +196,10 @@ Partial Public Class frmEnroll
                         End If
                     Next
                 ElseIf existingUdf.udf_type = UDFData.UDFTypes.TIMESTAMP Then
-                    ' A date field is a text box that the calendar fills.
                     For Each subc As Control In udfctrl.Controls
-                        If TypeOf (subc) Is TextBox Then
-                            subc.Text = ""
+                        If TypeOf (subc) Is DateTimePicker Then
+                            Dim dtp = CType(subc, DateTimePicker)
+                            dtp.Value = Nothing
                             Exit For
                         End If
                     Next

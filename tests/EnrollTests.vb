@@ -421,6 +421,70 @@ Public Class EnrollTests
         AddUser("Amy", "Zulu")
         Assert.Equal("2001 to 2503 of 2503 L1999, F1999", nav())
         Assert.Equal("Zulu, Amy", host.lstRecords.SelectedItem.ToString())
+        XPEDatabase.Exec("UPDATE users SET deleted_at = datetime('now') WHERE last_name > 'L1999'")
+        host.ToolStripNavLast.PerformClick()
+        Assert.Equal("2001 to 2001 of 2001 L1999, F1999", nav())
+        Using New ModalAnswerer(ModalAnswerer.Reply(DialogResult.Yes))
+            ed.btnDelete.PerformClick()
+        End Using
+        Assert.Equal("1001 to 2000 of 2000 L0999, F999", nav())
+    End Sub
+
+    ''' <summary>Makes the service's database refuse the writes that sOn names ("INSERT ON users", ...).</summary>
+    Private Sub Refuse(sOn As String)
+        XPEDatabase.Exec("DROP TRIGGER IF EXISTS refuse; CREATE TRIGGER refuse BEFORE " & sOn & " BEGIN SELECT RAISE(FAIL, 'refused'); END;")
+    End Sub
+
+    <Fact>
+    Public Sub AnAddTheServiceRefusesIsReportedAndNothingIsSavedForAUserItDidNotSave()
+        OpenEnroll()
+        ed.tcEnroll.SelectedTab = ed.tabMisc
+        Using answers As New ModalAnswerer()
+            ed.btnAdd.PerformClick()
+            ed.txtFirstName.Text = "Amy"
+            ed.txtLastName.Text = "Zulu"
+            Udf("Vehicle").Controls.OfType(Of TextBox).Last().Text = "Bike"
+            Refuse("INSERT ON users")
+            ed.btnSave.PerformClick()
+            Assert.Empty(Column("SELECT value FROM users_udfs"))
+            For Each sOn In {"INSERT ON users_udfs", "INSERT ON group_users", "INSERT ON user_zones"}
+                Refuse(sOn)
+                ed.cboAccessGroup.SelectedIndex = 0
+                ed.clbZones.SetItemChecked(0, True)
+                ed.btnSave.PerformClick()
+                Assert.Equal("ADDING USER", ed.lblInstruction.Text)
+            Next
+            Assert.Equal(4, answers.Texts.Count)
+            Assert.All(answers.Texts, Sub(t) Assert.Matches("(?s)^Failed to Save User: .*refused", t))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AnUpdateTheServiceRefusesIsReportedAndAFailedBadgeEditIsSavedNextTime()
+        OpenEnroll("INSERT INTO badges (badge_no, user_id) VALUES ('1002', 1); UPDATE users SET picture_id = 1 WHERE id = 1;")
+        XPEDatabase.Exec("INSERT INTO pictures (picture) VALUES (@p0)", Png(40, 30, Color.Red))
+        SelectUser("Doe, Jane")
+        Using answers As New ModalAnswerer()
+            ed.dgvBadges.Rows(0).Cells("colBDF1").Value = "Sales"
+            ed.dgvBadges.Rows(1).Cells("colBDF1").Value = "Ops"
+            Refuse("UPDATE ON badges WHEN NEW.badge_no = '1001'")
+            ed.btnSave.PerformClick()
+            Assert.Equal({"1001 ", "1002 Ops"}, Column("SELECT badge_no || ' ' || IFNULL(badge_field_data_1, '') FROM badges ORDER BY id"))
+            Assert.Matches("(?s)^Failed to Save User: Failed to update badge 1001 .*refused", answers.Texts.Single())
+            XPEDatabase.Exec("DROP TRIGGER refuse")
+            ed.btnSave.PerformClick()
+            Assert.Equal({"1001 Sales", "1002 Ops"}, Column("SELECT badge_no || ' ' || IFNULL(badge_field_data_1, '') FROM badges ORDER BY id"))
+        End Using
+        Refuse("UPDATE ON users WHEN NEW.picture_id IS NOT OLD.picture_id")
+        Using answers As New ModalAnswerer(Sub(f)
+                                               CType(f, frmCropImage).m_rcCrop = New Rectangle(5, 5, 20, 20)
+                                               CType(f, frmCropImage).btnOK.PerformClick()
+                                           End Sub)
+            ed.btnPicCrop.PerformClick()
+            ed.btnSave.PerformClick()
+            Assert.Equal({"Failed to Save picture", "Failed to Save User"}, answers.Texts.Skip(1).Select(Function(t) t.Split(":"c)(0)))
+        End Using
+        Assert.Equal({"1"}, Column("SELECT picture_id FROM users WHERE id = 1"))
     End Sub
 
     <Fact>
@@ -457,6 +521,18 @@ Public Class EnrollTests
             ed.btnAddUserBadge.PerformClick()
         End Using
         Assert.Equal({"", "Expired", ""}, ed.dgvBadges.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("colInvalid").Value)))
+    End Sub
+
+    <Fact>
+    Public Sub AClearedTextOrDateUdfValueIsDeleted()
+        OpenEnroll("INSERT INTO users_udfs (udf_id, user_id, value) VALUES (2, 2, 'Van'), (3, 2, '2024-05-06');")
+        ed.tcEnroll.SelectedTab = ed.tabMisc
+        SelectUser("Brown, Al")
+        For Each sName In {"Vehicle", "Induction"}
+            Udf(sName).Controls.OfType(Of TextBox).Last().Text = ""
+        Next
+        ed.btnSave.PerformClick()
+        Assert.Empty(Column("SELECT value FROM users_udfs WHERE udf_id > 1 AND deleted_at IS NULL"))
     End Sub
 
     <Fact>

@@ -111,6 +111,7 @@ Public Class ServiceEventTests
         LogIn()
         Dim activity = Page(Of frmActivity)(GUARD_PAGES.ACTIVITY), events = Page(Of frmEvents)(GUARD_PAGES.EVENTS)
         Dim answers = Page(Of frmQuestionnaire)(GUARD_PAGES.QUESTIONNAIRE), info = Page(Of frmAddEditInfo)(GUARD_PAGES.ADDEDITINFO)
+        Dim muster = Page(Of frmMuster)(GUARD_PAGES.MUSTER)
         info.lstUsers.SelectedIndex = 1
         env.Sql("UPDATE settings SET NCLastName = 'Surname', TileImageSize = 96")
         env.Sql("UPDATE udfs SET name = 'Dept'")
@@ -120,6 +121,7 @@ Public Class ServiceEventTests
         Next
         Assert.Equal({"First Name", "Surname", "Dept"}, {0, 1, 5}.Select(Function(i) info.lvInfo.Items(i).Text).ToArray())
         Assert.Equal(New Size(96, 96), XPressEntryForms.cSharedClientHelpers.SharedClientImageList.ImageSize)
+        Assert.Same(XPressEntryForms.cSharedClientHelpers.SharedClientImageList, muster.lvMuster.LargeImageList)
     End Sub
 
     <Fact>
