@@ -395,9 +395,9 @@ Public Class frmHostUsers : Inherits WeifenLuo.WinFormsUI.Docking.DockContent
         ' This runs even when the fetch failed. iTotalRecords then stays 0, so the toolbar is
         ' hidden and the list is emptied.
         UpdatePagination(iTotalRecords, ILIMIT)
-        ' Last, or a deletion that empties the final page, moves the page only once the count is
-        ' known, so the page it moves to is fetched now.
-        If m_iCurrentPage * ILIMIT <> iOffset Then
+        ' Last, or a deletion that empties the final page, moves the page back only once the count
+        ' is known, so the page it moves to is fetched now.
+        If m_iCurrentPage * ILIMIT < iOffset Then
             LoadUserList(iUserID)
             Exit Sub
         End If
