@@ -23,18 +23,14 @@ Namespace Global.XPressEntryForms
             Dim pnl As New FlowLayoutPanel With {.Dock = DockStyle.Top, .AutoSize = True}
             pnl.Controls.AddRange({cboRecent, btnAllUsers})
             Controls.AddRange({lvActivity, pnl})
-            HandleSettingsChanged(settings)
             ' With a handle from the start, InvokeRequired tells the poll timer's thread apart.
             CreateHandle()
+            HandleSettingsChanged(settings)
             cboRecent.SelectedIndex = RECENT_FILTER_TIME.ONEDAY
         End Sub
 
         Public Sub HandleSettingsChanged(settings As cSettingsVariables)
-            If InvokeRequired Then
-                BeginInvoke(New Action(Of cSettingsVariables)(AddressOf HandleSettingsChanged), settings)
-                Return
-            End If
-            lvActivity.Columns(1).Text = String.Join(", ", cSharedClientHelpers.NameCaptions(settings))
+            OnUIThread(Me, Sub() lvActivity.Columns(1).Text = String.Join(", ", cSharedClientHelpers.NameCaptions(settings)))
         End Sub
 
         ''' <summary>The activity rows show no UDF values, so new UDF definitions change nothing here.</summary>
@@ -43,14 +39,12 @@ Namespace Global.XPressEntryForms
 
         ''' <summary>Adds the activity that passes the page's filters to the top of the list.</summary>
         Public Sub HandleServerActivity(lst As List(Of ActivityData))
-            If InvokeRequired Then
-                BeginInvoke(New Action(Of List(Of ActivityData))(AddressOf HandleServerActivity), lst)
-                Return
-            End If
-            Dim dFrom = ConvertCboFilterIndexToDate(cboRecent.SelectedIndex)
-            For Each a In lst.Where(Function(x) (m_iUserID < 1 OrElse x.user_id = m_iUserID) AndAlso x.timestamp.GetValueOrDefault().ToLocalTime() >= dFrom)
-                cSharedClientHelpers.AddActivity(lvActivity, a)
-            Next
+            OnUIThread(Me, Sub()
+                               Dim dFrom = ConvertCboFilterIndexToDate(cboRecent.SelectedIndex)
+                               For Each a In lst.Where(Function(x) (m_iUserID < 1 OrElse x.user_id = m_iUserID) AndAlso x.timestamp.GetValueOrDefault().ToLocalTime() >= dFrom)
+                                   cSharedClientHelpers.AddActivity(lvActivity, a)
+                               Next
+                           End Sub)
         End Sub
 
         ''' <summary>Shows only userId's activity; -1 shows everyone's again.</summary>

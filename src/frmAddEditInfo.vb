@@ -35,21 +35,17 @@ Namespace Global.XPressEntryForms
         End Sub
 
         Public Sub HandleSettingsChanged(settings As cSettingsVariables)
-            If InvokeRequired Then
-                BeginInvoke(New Action(Of cSettingsVariables)(AddressOf HandleSettingsChanged), settings)
-                Return
-            End If
-            m_Settings = settings
-            LoadInfo()
+            OnUIThread(Me, Sub()
+                               m_Settings = settings
+                               LoadInfo()
+                           End Sub)
         End Sub
 
         Public Sub HandleUDFsChanged(lUDFs As List(Of UDFData))
-            If InvokeRequired Then
-                BeginInvoke(New Action(Of List(Of UDFData))(AddressOf HandleUDFsChanged), lUDFs)
-                Return
-            End If
-            m_UDFs = lUDFs
-            LoadInfo()
+            OnUIThread(Me, Sub()
+                               m_UDFs = lUDFs
+                               LoadInfo()
+                           End Sub)
         End Sub
 
         ''' <summary>A deleted user, badge or UDF value changes the list or the info as a changed one does.</summary>
@@ -58,11 +54,7 @@ Namespace Global.XPressEntryForms
         End Sub
 
         Public Sub HandleDataChanged(lst As List(Of BaseData))
-            If InvokeRequired Then
-                BeginInvoke(New Action(Of List(Of BaseData))(AddressOf HandleDataChanged), lst)
-                Return
-            End If
-            If lst.Any(Function(b) TypeOf b Is UserData OrElse TypeOf b Is BadgeData OrElse TypeOf b Is UsersUDFsData) Then LoadUsers()
+            If lst.Any(Function(b) TypeOf b Is UserData OrElse TypeOf b Is BadgeData OrElse TypeOf b Is UsersUDFsData) Then OnUIThread(Me, AddressOf LoadUsers)
         End Sub
 
         Private Function SelectedUserID() As Integer

@@ -14,39 +14,29 @@ Namespace Global.XPressEntryForms
             lvEvents.Dock = DockStyle.Top
             lvEvents.Height = 160
             Controls.AddRange({lvActivity, New Splitter With {.Dock = DockStyle.Top}, lvEvents})
-            HandleSettingsChanged(settings)
             ' With a handle from the start, InvokeRequired tells the poll timer's thread apart.
             CreateHandle()
+            HandleSettingsChanged(settings)
             LoadEvents()
         End Sub
 
         ''' <summary>The event changed, came or went: the list is read again, keeping the selection.</summary>
         Public Sub HandleEventModified(iEventID As Integer)
-            If InvokeRequired Then
-                BeginInvoke(New Action(Of Integer)(AddressOf HandleEventModified), iEventID)
-                Return
-            End If
-            LoadEvents()
+            OnUIThread(Me, AddressOf LoadEvents)
         End Sub
 
         Public Sub HandleSettingsChanged(settings As cSettingsVariables)
-            If InvokeRequired Then
-                BeginInvoke(New Action(Of cSettingsVariables)(AddressOf HandleSettingsChanged), settings)
-                Return
-            End If
-            lvActivity.Columns(1).Text = String.Join(", ", cSharedClientHelpers.NameCaptions(settings))
+            OnUIThread(Me, Sub() lvActivity.Columns(1).Text = String.Join(", ", cSharedClientHelpers.NameCaptions(settings)))
         End Sub
 
         ''' <summary>Adds the selected event's activity to the top of its list.</summary>
         Public Sub HandleServerActivity(lst As List(Of ActivityData))
-            If InvokeRequired Then
-                BeginInvoke(New Action(Of List(Of ActivityData))(AddressOf HandleServerActivity), lst)
-                Return
-            End If
-            Dim iID = SelectedEventID()
-            For Each a In lst.Where(Function(x) iID > 0 AndAlso x.event_id = iID)
-                cSharedClientHelpers.AddActivity(lvActivity, a)
-            Next
+            OnUIThread(Me, Sub()
+                               Dim iID = SelectedEventID()
+                               For Each a In lst.Where(Function(x) iID > 0 AndAlso x.event_id = iID)
+                                   cSharedClientHelpers.AddActivity(lvActivity, a)
+                               Next
+                           End Sub)
         End Sub
 
         Private Function SelectedEventID() As Integer

@@ -14,33 +14,27 @@ Namespace Global.XPressEntryForms
             Me.Text = "Questionnaire"
             m_Api = api
             Controls.Add(lvAnswers)
+            ' With a handle from the start, InvokeRequired tells the poll timer's thread apart.
+            CreateHandle()
             HandleSettingsSaved(settings)
             AddHandler m_Api.DataObjectsChanged, AddressOf HandleDataChanged
             AddHandler m_Api.DataObjectsDeleted, AddressOf HandleDataChanged
             AddHandler m_Api.OnSettingsSaved, AddressOf HandleSettingsSaved
-            ' With a handle from the start, InvokeRequired tells the poll timer's thread apart.
-            CreateHandle()
             LoadAnswers()
         End Sub
 
         ''' <summary>New, changed or deleted answers among the rows: the list is read again.</summary>
         Private Sub HandleDataChanged(lst As List(Of BaseData))
             If Not lst.Any(Function(b) TypeOf b Is QuestionnaireAnswerData) Then Return
-            If InvokeRequired Then
-                BeginInvoke(New MethodInvoker(AddressOf LoadAnswers))
-            Else
-                LoadAnswers()
-            End If
+            OnUIThread(Me, AddressOf LoadAnswers)
         End Sub
 
         ''' <summary>The user column takes the settings' name captions.</summary>
         Private Sub HandleSettingsSaved(settings As cSettingsVariables)
-            If InvokeRequired Then
-                BeginInvoke(New Action(Of cSettingsVariables)(AddressOf HandleSettingsSaved), settings)
-                Return
-            End If
-            settings.DeserializeHash("")
-            lvAnswers.Columns(1).Text = String.Join(", ", cSharedClientHelpers.NameCaptions(settings))
+            OnUIThread(Me, Sub()
+                               settings.DeserializeHash("")
+                               lvAnswers.Columns(1).Text = String.Join(", ", cSharedClientHelpers.NameCaptions(settings))
+                           End Sub)
         End Sub
 
         Private Sub LoadAnswers()

@@ -2,7 +2,7 @@ Imports XPressEntryClient
 
 Namespace Global.XPressEntryForms
 
-    ''' <summary>What the alarm, muster, occupancy and reader pages share.</summary>
+    ''' <summary>What the pages share: their UI thread, rows and times; cOccupants below serves muster and occupancy.</summary>
     Friend Module modPages
 
         ''' <summary>
