@@ -1,6 +1,6 @@
 Imports Ralvaria.Utilities
 
-Public Module modGlobaXPElINI
+Public Module modGlobalXPEINI
     Public Const GLOBAL_INI_FILENAME As String = "default_settings.ini"
 
     ''' <summary>
