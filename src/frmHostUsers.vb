@@ -38,32 +38,32 @@ Public Class frmHostUsers : Inherits WeifenLuo.WinFormsUI.Docking.DockContent
         ' This call is required by the designer.
         InitializeComponent()
         Dim strErr As String = ""
-        Dim i As Form = Nothing
+        Dim frm As Form = Nothing
 
         If gp = modXPEModelDataTypes.GUARD_PAGES.ENROLL_NEW Then
-            i = New frmEnroll(settings, udfs)
-            m_ChildForm = CType(i, IUserDockInterface)
+            frm = New frmEnroll(settings, udfs)
+            m_ChildForm = CType(frm, IUserDockInterface)
             m_ChildForm.DockIntoHostForm(dpHost, strErr)
             Me.Text = "Enroll"
         ElseIf gp = modXPEModelDataTypes.GUARD_PAGES.ENROLL_VISITOR Then
-            i = New frmVisitor(settings, udfs)
-            m_ChildForm = CType(i, IUserDockInterface)
+            frm = New frmVisitor(settings, udfs)
+            m_ChildForm = CType(frm, IUserDockInterface)
             m_ChildForm.DockIntoHostForm(dpHost, strErr)
             Me.Text = "Enroll Visitor"
         ElseIf gp = modXPEModelDataTypes.GUARD_PAGES.EDUCATION_USERS Then
-            i = New frmEducationEnroll(settings, udfs)
-            m_ChildForm = CType(i, IUserDockInterface)
+            frm = New frmEducationEnroll(settings, udfs)
+            m_ChildForm = CType(frm, IUserDockInterface)
             m_ChildForm.DockIntoHostForm(dpHost, strErr)
             Me.Text = "Edu Enroll"
         ElseIf gp = modXPEModelDataTypes.GUARD_PAGES.BLUVISION_ENROLL Then
-            i = New frmBluvisionEnroll(settings, udfs)
-            m_ChildForm = CType(i, IUserDockInterface)
+            frm = New frmBluvisionEnroll(settings, udfs)
+            m_ChildForm = CType(frm, IUserDockInterface)
             m_ChildForm.DockIntoHostForm(dpHost, strErr)
             Me.Text = "Enroll"
         End If
-        ' gp must be one of the four page types above, or i is still Nothing here.
-        If Not i.Icon Is Nothing Then
-            Me.Icon = i.Icon
+        ' gp must be one of the four page types above, or frm is still Nothing here.
+        If Not frm.Icon Is Nothing Then
+            Me.Icon = frm.Icon
         End If
     End Sub
     Sub HandleSettingsChanged(settings As cSettingsVariables)

@@ -51,7 +51,7 @@ Public Class frmResetPassword
             ' Enter runs the same check and save as the Confirm button.
             btnConfirmResetPassword_Click(sender, e)
             e.Handled = True
-        ElseIf AscW(e.KeyChar) = 27 Then
+        ElseIf AscW(e.KeyChar) = Keys.Escape Then
             Me.txtNewPassword.Focus()
             Me.txtNewPassword.SelectAll()
             Me.Close()
@@ -62,8 +62,8 @@ Public Class frmResetPassword
 
     Private Function VerifyPassword(ByRef sErr As String) As Boolean
         Dim bValid As Boolean = True
-        ' The messages at 272 and 274 repeat these minimums, so change them together.
-        Dim iMinPwLenght As Integer = IIf(m_Settings.BEnforceStrictPassword, 8, 4)
+        ' The messages below repeat these minimums, so change them together.
+        Dim iMinPwLength As Integer = IIf(m_Settings.BEnforceStrictPassword, 8, 4)
         Dim sPassword = Me.txtNewPassword.Text
         Dim sPasswordConfirmation = Me.txtConfirmPassword.Text
 
@@ -77,7 +77,7 @@ Public Class frmResetPassword
             Return bValid
         End If
 
-        If Len(sPassword) < iMinPwLenght Then
+        If Len(sPassword) < iMinPwLength Then
             If m_Settings.BEnforceStrictPassword Then
                 sErr = GetLocalizedResource("frmMain_7817_Password_must_be_at_least_8_characters")
             Else

@@ -238,8 +238,7 @@ Module modGuard
             g_UDFs.Clear()
             For Each bd In bds
                 ' A row of another type throws here, and the Catch turns that into a False result.
-                Dim dt As UDFData = CType(bd, UDFData)
-                g_UDFs.Add(dt)
+                g_UDFs.Add(CType(bd, UDFData))
             Next
             Return True
         Catch ex As Exception
@@ -251,14 +250,11 @@ Module modGuard
 
     Private Function ReloadClientReaderID(ByRef sErr As String) As Boolean
         ReloadClientReaderID = True
-        Dim serr2 As String = ""
-        Dim id = WindowsIdentity.GetCurrent
-        Dim ComputerAndUser = My.Computer.Name & "- " & id.Name
+        Dim sReaderName As String = ""
         Try
-            ' The last argument is filled with the reader name, which is why it is copied into
-            ' g_sClientReaderName.
-            g_iClientReaderID = g_cXPEAPIService.FindOrCreateClientReader(My.Computer.Name, DeviceManagement.GetDeviceId, serr2)
-            g_sClientReaderName = serr2
+            ' The last argument is filled with the reader name.
+            g_iClientReaderID = g_cXPEAPIService.FindOrCreateClientReader(My.Computer.Name, DeviceManagement.GetDeviceId, sReaderName)
+            g_sClientReaderName = sReaderName
             Return True
         Catch ex As Exception
             sErr = ex.Message
@@ -338,9 +334,9 @@ Module modGuard
     ''' one.
     ''' </summary>
     Private Sub GuardFormClosedEventHandler(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs)
-        For Each filtr In lstForms.Keys
-            If lstForms(filtr) Is sender Then
-                lstForms.TryRemove(filtr, CType(sender, Form))
+        For Each pg In lstForms.Keys
+            If lstForms(pg) Is sender Then
+                lstForms.TryRemove(pg, CType(sender, Form))
             End If
         Next
     End Sub
@@ -608,11 +604,9 @@ Module modGuard
         ' While logging out, the layout being torn down must not overwrite the saved one.
         If g_bLoggingOut Then Return
         If g_frmMDIHost Is Nothing Then Return
-        Dim sbPanelString As New StringBuilder
         Dim sPanelString As String = ""
 
         Using ms As New MemoryStream
-            Dim utf8Enc As New UTF8Encoding()
             g_frmMDIHost.DockPanel1.SaveAsXml(ms, Encoding.UTF8)
             ms.Position = 0
             Using reader As New StreamReader(ms)

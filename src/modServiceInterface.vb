@@ -192,7 +192,6 @@ Module modServiceInterface
             If frm Is Nothing = False Then
                 CType(frm, XPressEntryForms.frmAddEditInfo).HandleSettingsChanged(settings)
             End If
-            frm = modGuard.GetExistingForm(GUARD_PAGES.ViewAlarms)
             frm = modGuard.GetExistingForm(GUARD_PAGES.Guests)
             ' Guests, HostUsers and Guardians pages are all handled by frmHostUsers, so each
             ' gets the same call.
@@ -427,8 +426,7 @@ Module modServiceInterface
 
         frm = modGuard.GetExistingForm(GUARD_PAGES.ViewOccupancy)
         If frm Is Nothing = False Then
-            Dim frmOccupancy As XPressEntryForms.frmOccupancy = CType(frm, XPressEntryForms.frmOccupancy)
-            frmOccupancy.UserZoneChangedHandler(lst)
+            CType(frm, XPressEntryForms.frmOccupancy).UserZoneChangedHandler(lst)
         End If
 
         frm = modGuard.GetExistingForm(GUARD_PAGES.ListOccupancyChanges)
