@@ -29,8 +29,7 @@ Partial Public Class frmEnroll
         Dim cbTemp As DataGridViewComboBoxColumn = dgvBadges.Columns("colBadgeType")
         cbTemp.Items.Clear() 'Needed because the grid does not clear rows when populating from server.
         If m_lstBadgeTypes IsNot Nothing Then
-            For Each badgeData In m_lstBadgeTypes
-                Dim btData As BadgeTypeData = badgeData
+            For Each btData As BadgeTypeData In m_lstBadgeTypes
                 cbTemp.Items.Add(New ItemWithID(btData.name, btData.id))
             Next
         End If
@@ -40,8 +39,7 @@ Partial Public Class frmEnroll
         cbTemp.ValueMember = "ID"
         cbTemp.DisplayMember = "NAME"
         If m_lstBadges IsNot Nothing AndAlso m_lstBadges.Count > 0 Then
-            For Each badgeData In m_lstBadges
-                Dim bData As BadgeData = badgeData
+            For Each bData As BadgeData In m_lstBadges
                 Dim sExpirationDate As String = ""
                 ' A missing date, or one before 1 Jan 1980, shows as a blank cell. For example, a
                 ' default 0001-01-01 value displays as blank rather than as a real date.
@@ -60,24 +58,23 @@ Partial Public Class frmEnroll
                 End If
                 ' Eleven cells, indexes 0 to 10. Rows.Add fills cells in column order, so this
                 ' order must follow the grid's column order.
-                Dim sLine2(10) As String
-                sLine2(0) = bData.external_id 'External ID (Correlates to API Object External ID) 
-                sLine2(1) = bData.id
-                sLine2(2) = bData.badge_no
-                sLine2(3) = bData.badge_field_data_1
-                sLine2(4) = bData.badge_field_data_2
-                sLine2(5) = bData.badge_field_data_3
-                sLine2(6) = sLastUsedDate
-                sLine2(7) = sExpirationDate
-                sLine2(8) = bData.invalid
-                sLine2(9) = "" 'Can't send External, so blank on client
-                sLine2(10) = bData.facility_code
-                dgvBadges.Rows.Add(sLine2)
+                Dim sCells(10) As String
+                sCells(0) = bData.external_id 'External ID (Correlates to API Object External ID) 
+                sCells(1) = bData.id
+                sCells(2) = bData.badge_no
+                sCells(3) = bData.badge_field_data_1
+                sCells(4) = bData.badge_field_data_2
+                sCells(5) = bData.badge_field_data_3
+                sCells(6) = sLastUsedDate
+                sCells(7) = sExpirationDate
+                sCells(8) = bData.invalid
+                sCells(9) = "" 'Can't send External, so blank on client
+                sCells(10) = bData.facility_code
+                dgvBadges.Rows.Add(sCells)
                 ' The row just added is always the last one, so its badge type is set by column
                 ' name after the add.
                 Dim iRow = dgvBadges.Rows.Count - 1
                 dgvBadges.Rows(iRow).Cells("colBadgeType").Value = bData.badge_type_id.ToString
-                iRow += 1
 
             Next
         End If
@@ -122,14 +119,12 @@ Partial Public Class frmEnroll
                 'm_picture will have gotten set with the picture when they Find all users.
                 If m_picture IsNot Nothing Then
                     If m_picture.picture IsNot Nothing Then
-                        Dim bmpUserImage = ByteArrayToImage(m_picture.picture)
-                        setImageIntoPicRect(bmpUserImage, picEmp, m_picEmpRect)
+                        setImageIntoPicRect(ByteArrayToImage(m_picture.picture), picEmp, m_picEmpRect)
                         btnPicDelete.Enabled = True
                         btnPicChange.Enabled = True
                     End If
                 Else
-                    Dim bmpUserImage = My.Resources.blank_face
-                    setImageIntoPicRect(bmpUserImage, picEmp, m_picEmpRect)
+                    setImageIntoPicRect(My.Resources.blank_face, picEmp, m_picEmpRect)
                     btnPicDelete.Enabled = False
                     btnPicChange.Enabled = False
                 End If
@@ -197,8 +192,8 @@ Partial Public Class frmEnroll
         End With
         Try
             bSuccess = g_cXPEAPIService.UpdateOrCreateDataObject(m_SelectedUserData, sErr)
-        Catch Exception As Exception
-            sErr = Exception.Message
+        Catch ex As Exception
+            sErr = ex.Message
             bSuccess = False
             UpdateServiceStatus(False, CONNECTION_STATUS.ERR_OTHER, sErr)
         End Try
@@ -229,11 +224,8 @@ Partial Public Class frmEnroll
             bData.facility_code = nudFacilityCode.Value
             bData.user_id = m_SelectedUserData.id
             ' Activation is today at midnight, and expiration is fixed at 1 Jan 2030.
-            Dim dtActivation As Date? = (New Date(Date.Now.Year, Date.Now.Month, Date.Now.Day))
-            Dim dtExpiration As Date? = (New Date(2030, 1, 1))
-            bData.activation_date = dtActivation
-            bData.expiration_date = dtExpiration
-            bData.user_id = m_SelectedUserData.id
+            bData.activation_date = New Date(Date.Now.Year, Date.Now.Month, Date.Now.Day)
+            bData.expiration_date = New Date(2030, 1, 1)
             If bSuccess Then
                 bSuccess = AddBadge(bData, sErr)
             End If
@@ -326,12 +318,10 @@ Partial Public Class frmEnroll
 
     End Function
     Private Function UpdateBadge(bData As BadgeData, ByRef sErr As String) As Boolean
-        Dim bSuccess As Boolean = g_cXPEAPIService.UpdateOrCreateDataObject(bData, sErr)
-        Return bSuccess
+        Return g_cXPEAPIService.UpdateOrCreateDataObject(bData, sErr)
     End Function
     Private Function DeleteBadge(iBadge As Integer, ByRef sErr As String) As Boolean
-        Dim bSuccess As Boolean = g_cXPEAPIService.DeleteDataObject(ApplicationDataTypes.BADGES, iBadge, sErr)
-        Return bSuccess
+        Return g_cXPEAPIService.DeleteDataObject(ApplicationDataTypes.BADGES, iBadge, sErr)
     End Function
 #End Region
 
@@ -346,7 +336,6 @@ Partial Public Class frmEnroll
         Dim pData As PictureData = Nothing
         If picEmp.Image IsNot Nothing Then
             pData = New PictureData
-            Dim bmTemp As Bitmap = Nothing
             Dim bArrayPictureData = ConvertImageToByteArray(picEmp.Image)
             pData.id = -1
             If bArrayPictureData.Length > 1000000 Then 'Too big to send to the server, or store in the database. Resize it.
@@ -426,15 +415,13 @@ Partial Public Class frmEnroll
         Dim bSuccess As Boolean = True
         Dim lZonesSelected As New List(Of ZoneData)
         If clbZones.Items.Count > 0 Then
-            Dim iCount = clbZones.Items.Count
-            For iLoop = 0 To iCount - 1
+            For iLoop = 0 To clbZones.Items.Count - 1
                 If clbZones.GetItemChecked(iLoop) Then
                     lZonesSelected.Add(clbZones.Items(iLoop))
                 End If
             Next
         End If
         If lZonesSelected.Count < 1 Then Return True
-        bSuccess = True
         For Each zData In lZonesSelected
             Dim tzTemp As New UserZoneData()
             tzTemp.zone_id = zData.id
@@ -461,7 +448,6 @@ Partial Public Class frmEnroll
         If String.IsNullOrEmpty(txtFirstName.Text) Then
             lblErrFirstName.Visible = True
             SetFocusToTextBox(txtFirstName)
-            lblErrFirstName.Visible = True
             sErr &= "First Name Empty" & vbCrLf
             bSuccess = False
         End If
@@ -577,7 +563,6 @@ Partial Public Class frmEnroll
         End If
         RemoveHandler videoSource.NewFrame, AddressOf VideoSource_NewFrame
         AddHandler videoSource.NewFrame, AddressOf VideoSource_NewFrame
-        Dim hc = videoSource.Source
         Dim lCap As List(Of VideoCapabilities) = videoSource.VideoCapabilities.ToList
         If lCap.Count > 0 Then
             If My.Settings.CameraSettingsToUse > -1 Then

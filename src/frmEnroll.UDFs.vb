@@ -302,9 +302,9 @@ Partial Public Class frmEnroll
     End Sub
 
     Public Sub ClearUDFValues()
-        For Each udctrl As Control In flpUDF.Controls
-            If TypeOf (udctrl.Tag) Is String Then Continue For
-            Dim existingUdf As UDFData = udctrl.Tag
+        For Each udfctrl As Control In flpUDF.Controls
+            If TypeOf (udfctrl.Tag) Is String Then Continue For
+            Dim existingUdf As UDFData = udfctrl.Tag
             ' Passing empty strings unchecks checkboxes and empties text and date boxes. Row ID
             ' Tags are left as they are.
             SetUDFValue(existingUdf, "", "")
@@ -395,7 +395,7 @@ Partial Public Class frmEnroll
     End Function
 
     Private Function SaveUDFValues(ByVal iUser As Integer, ByRef sErr As String) As Boolean
-        Dim DlgResp = True
+        Dim bSuccess = True
         Dim lstUDFVals = GetUDFValues(iUser)
         ' Values are sent one at a time. An exception stops the loop, puts its message in sErr and
         ' returns False. Values already sent are not undone here.
@@ -403,23 +403,23 @@ Partial Public Class frmEnroll
             For Each udfVal In lstUDFVals
                 ' A value the service refuses makes the save fail; the rest are still sent.
                 If String.IsNullOrEmpty(udfVal.value) AndAlso udfVal.ID > 0 Then
-                    If Not g_cXPEAPIService.DeleteDataObject(ApplicationDataTypes.USER_UDFS, udfVal.ID, sErr) Then DlgResp = False
+                    If Not g_cXPEAPIService.DeleteDataObject(ApplicationDataTypes.USER_UDFS, udfVal.ID, sErr) Then bSuccess = False
                 ElseIf String.IsNullOrEmpty(udfVal.value) Then
                     Continue For
                 Else
-                    If Not g_cXPEAPIService.UpdateOrCreateDataObject(udfVal, sErr) Then DlgResp = False
+                    If Not g_cXPEAPIService.UpdateOrCreateDataObject(udfVal, sErr) Then bSuccess = False
                 End If
             Next
 
         Catch ex As Exception
             sErr = ex.Message
-            DlgResp = False
+            bSuccess = False
         End Try
-        Return DlgResp
+        Return bSuccess
     End Function
 
     Private Function FillUDFsForUser(ByRef sErr As String) As Boolean
-        Dim DlgResp = False
+        Dim bSuccess = False
         Dim lstUDFVals As List(Of BaseData) = Nothing
         ' Clearing first makes fields with no stored row show empty rather than the previous
         ' person's values.
@@ -429,10 +429,10 @@ Partial Public Class frmEnroll
             lstUDFVals = g_cXPEAPIService.FindDataObjects(ApplicationDataTypes.USER_UDFS, " WHERE deleted_at IS NULL AND user_id =" & m_ID,
                                                           -1, 0, "", sErr, "")
 
-            DlgResp = True
+            bSuccess = True
         Catch ex As Exception
             sErr = ex.Message
-            DlgResp = False
+            bSuccess = False
         End Try
         ' Values are applied even when the call failed, using whatever list came back. Each item
         ' is cast to UsersUDFsData.
@@ -442,7 +442,7 @@ Partial Public Class frmEnroll
             Next
         End If
 
-        Return DlgResp
+        Return bSuccess
     End Function
 
     Private Sub btnViewEmpHistory_Click(sender As Object, e As EventArgs) Handles btnViewEmpHistory.Click
@@ -518,10 +518,9 @@ Partial Public Class frmEnroll
 
     Private Sub SetPrinterSettingsToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles SetPrinterSettingsToolStripMenuItem.Click
         Dim pd As PrintDialog = New PrintDialog()
-        Dim dr As DialogResult = pd.ShowDialog()
         ' Only OK stores the page settings of the chosen printer, serialized to a string by the
         ' badge printing object.
-        If dr = DialogResult.OK Then
+        If pd.ShowDialog() = DialogResult.OK Then
             My.Settings.SerializedPrinterSettings = bp.SerializePrintObject(Of System.Drawing.Printing.PageSettings)(pd.PrinterSettings.DefaultPageSettings)
             My.Settings.Save()
         End If
