@@ -209,11 +209,11 @@ Namespace XPressEntryAPIServiceInterface
             End Try
         End Sub
 
-        ''' <summary>Activity, data changes, events, settings and UDFs (issue 5).</summary>
+        ''' <summary>Activity, data changes, events, settings and UDFs.</summary>
         Partial Private Sub PollData()
         End Sub
 
-        ''' <summary>Alarms, users' zones and readers (issue 6).</summary>
+        ''' <summary>Alarms, users' zones and readers.</summary>
         Partial Private Sub PollDevices()
         End Sub
 

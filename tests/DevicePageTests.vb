@@ -39,7 +39,7 @@ Public Class DevicePageTests
     End Function
 
     <Fact>
-    Public Sub J24_NewAlarmsArriveChangedOnesUpdateAndTheMainWindowPopsUpTheirCount()
+    Public Sub NewAlarmsArriveChangedOnesUpdateAndTheMainWindowPopsUpTheirCount()
         env.Sql("INSERT INTO alarms (timestamp, alarm_source_type, description) VALUES ('2024-05-01 08:00:00', 3, 'Zone overflow')")
         Dim frm = CType(Open(GUARD_PAGES.ALARMS), frmAlarms)
         Assert.Equal({"Zone|Zone overflow|No"}, Rows(frm.lvAlarms, 1, 2, 3))
@@ -58,7 +58,7 @@ Public Class DevicePageTests
     End Sub
 
     <Fact>
-    Public Sub J25_TheMusterFollowsZoneChangesAndActivity()
+    Public Sub TheMusterFollowsZoneChangesAndActivity()
         env.Sql("INSERT INTO users (first_name, last_name, current_zone_id) VALUES ('Ann', 'Adams', 1), ('Bob', 'Brown', -1), ('Cy', 'Clark', -1)")
         Dim frm = CType(Open(GUARD_PAGES.MUSTER), frmMuster)
         Assert.Equal({"All zones|1", "Lobby|1", "Yard|0"}, Rows(frm.lvZones))
@@ -77,7 +77,7 @@ Public Class DevicePageTests
     End Sub
 
     <Fact>
-    Public Sub J26_OccupancyFollowsZoneChangesAndChangedRowsAndItsReportArrivesAsAPdf()
+    Public Sub OccupancyFollowsZoneChangesAndChangedRowsAndItsReportArrivesAsAPdf()
         env.Sql("INSERT INTO users (first_name, last_name, current_zone_id, current_zone_timestamp, last_seen_timestamp) VALUES ('Ann', 'Adams', 1, '2024-05-01 08:00:00', '2024-05-01 08:00:00'), ('Bob', 'Brown', 2, '2024-05-01 09:00:00', '2024-05-01 10:30:00')")
         Dim frm = CType(Open(GUARD_PAGES.OCCUPANCY), frmOccupancy)
         env.Sql("UPDATE users SET current_zone_id = 1, current_zone_timestamp = '2024-05-01 10:00:00' WHERE id = 2")
@@ -112,7 +112,7 @@ Public Class DevicePageTests
     End Sub
 
     <Fact>
-    Public Sub J27_ReaderStatusFollowsDoorStreamStatusAndLocationChanges()
+    Public Sub ReaderStatusFollowsDoorStreamStatusAndLocationChanges()
         env.Sql("INSERT INTO doors (name, status) VALUES ('Front', 'Locked'), ('Dock', 'Open')")
         env.Sql("INSERT INTO readers (name, reader_type, connected, door_id, status, location) VALUES ('HH1', 'handheld', 1, 1, 'OK', 'Lobby')")
         Dim frm = CType(Open(GUARD_PAGES.READER_STATUS), frmReaderStatus)

@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Reflection
 Imports XPressEntryAPIServiceInterface
 
-''' <summary>The Enroll pages (J9 to J20) through frmHostUsers and its editor, then the rules they rest on.</summary>
+''' <summary>The Enroll pages through frmHostUsers and its editor, then the rules they rest on.</summary>
 Public Class EnrollTests
     Implements IDisposable
 
@@ -108,7 +108,7 @@ Public Class EnrollTests
     End Sub
 
     <Fact>
-    Public Sub J9_TheListShowsLastFirstAndSearches()
+    Public Sub TheListShowsLastFirstAndSearches()
         OpenEnroll()
         Assert.Equal({"Brown, Al", "Doe, Jane"}, Names())
         For Each sFind In {"e10", "jan", "row"}
@@ -125,7 +125,7 @@ Public Class EnrollTests
     End Sub
 
     <Fact>
-    Public Sub J10_SelectingAUserFillsTheEditorAndAnEditLocksTheList()
+    Public Sub SelectingAUserFillsTheEditorAndAnEditLocksTheList()
         OpenEnroll("UPDATE users SET telephone = '555-0100', picture_id = 1 WHERE id = 1;" &
                    "INSERT INTO users_udfs (udf_id, user_id, value, status) VALUES (2, 1, 'Red van', 'Parked');")
         XPEDatabase.Exec("INSERT INTO pictures (picture) VALUES (@p0)", Png(40, 30, Color.Red))
@@ -143,7 +143,7 @@ Public Class EnrollTests
     End Sub
 
     <Fact>
-    Public Sub J11_AddAppliesTheDefaultsAndSaveStoresItAll()
+    Public Sub AddAppliesTheDefaultsAndSaveStoresItAll()
         With Settings
             .LastUserProfileAdded = 2
             .LastCompanyAdded = 2
@@ -175,7 +175,7 @@ Public Class EnrollTests
     End Sub
 
     <Fact>
-    Public Sub J12_SaveUpdatesTheUserAndCancelReloadsIt()
+    Public Sub SaveUpdatesTheUserAndCancelReloadsIt()
         OpenEnroll()
         SelectUser("Doe, Jane")
         ed.txtLastName.Text = "Dough"
@@ -191,7 +191,7 @@ Public Class EnrollTests
     End Sub
 
     <Fact>
-    Public Sub J13_DeleteAsksFirstAndDeletesTheUserWithAllItsBadges()
+    Public Sub DeleteAsksFirstAndDeletesTheUserWithAllItsBadges()
         OpenEnroll("INSERT INTO badges (badge_no, user_id) VALUES ('1002', 1);")
         Using answers As New ModalAnswerer(ModalAnswerer.Reply(DialogResult.Yes), ModalAnswerer.Reply(DialogResult.No))
             SelectUser("Doe, Jane")
@@ -206,7 +206,7 @@ Public Class EnrollTests
     End Sub
 
     <Fact>
-    Public Sub J14_BadgesAddedRemovedOrEditedInTheGridAreSavedWithTheUser()
+    Public Sub BadgesAddedRemovedOrEditedInTheGridAreSavedWithTheUser()
         OpenEnroll("INSERT INTO badges (badge_no, user_id) VALUES ('1002', 1);")
         SelectUser("Doe, Jane")
         Using New ModalAnswerer(AddBadgeAnswer("2002"), AddBadgeAnswer("2003"))
@@ -228,7 +228,7 @@ Public Class EnrollTests
     End Sub
 
     <Fact>
-    Public Sub J15_AddCompanyStoresAndSelectsTheNewCompanyAndCancelAddsNone()
+    Public Sub AddCompanyStoresAndSelectsTheNewCompanyAndCancelAddsNone()
         OpenEnroll()
         SelectUser("Doe, Jane")
         Dim typeIn = Function(s As String, r As DialogResult) New Action(Of Form)(Sub(f)
@@ -244,7 +244,7 @@ Public Class EnrollTests
     End Sub
 
     <Fact>
-    Public Sub J16_ASnappedAndCroppedPictureIsSavedAndShownAgain()
+    Public Sub ASnappedAndCroppedPictureIsSavedAndShownAgain()
         Dim sCamDir = Directory.CreateDirectory(Path.Combine(env.Folder, "cam")).FullName
         File.WriteAllBytes(Path.Combine(sCamDir, "desk.png"), Png(64, 48, Color.Blue))
         Environment.SetEnvironmentVariable("XPE_CAMERA_DIR", sCamDir)
@@ -298,7 +298,7 @@ Public Class EnrollTests
     End Function
 
     <Fact>
-    Public Sub J17_PrintUsesTheProfileLayoutAndTheStoredPrinter()
+    Public Sub PrintUsesTheProfileLayoutAndTheStoredPrinter()
         If Not Printing.PrinterSettings.InstalledPrinters.Cast(Of String).Contains("PDF") Then
             Process.Start("cupsd").WaitForExit()
             Process.Start("lpadmin", "-p PDF -v cups-pdf:/ -E -P /usr/share/ppd/cups-pdf/CUPS-PDF_opt.ppd").WaitForExit()
@@ -329,7 +329,7 @@ Public Class EnrollTests
     End Sub
 
     <Fact>
-    Public Sub J18_UdfFieldsAreBuiltAndTheirValuesSavedAndLoaded()
+    Public Sub UdfFieldsAreBuiltAndTheirValuesSavedAndLoaded()
         OpenEnroll()
         ed.tcEnroll.SelectedTab = ed.tabMisc
         SelectUser("Brown, Al")
@@ -360,7 +360,7 @@ Public Class EnrollTests
     End Sub
 
     <Fact>
-    Public Sub J19_EduEnrollFiltersByProfileAndBluvisionEnrollAdds()
+    Public Sub EduEnrollFiltersByProfileAndBluvisionEnrollAdds()
         OpenEnroll("INSERT INTO user_profiles (name, can_login_handheld) VALUES ('Handheld', 1);")
         Page(GUARD_PAGES.EDU_ENROLL)
         Assert.IsType(Of frmEducationEnroll)(ed)
@@ -381,7 +381,7 @@ Public Class EnrollTests
     End Sub
 
     <Fact>
-    Public Sub J20_VisitorAddsVisitorsAndIssueBadgesIssuesBadges()
+    Public Sub VisitorAddsVisitorsAndIssueBadgesIssuesBadges()
         OpenEnroll()
         Page(GUARD_PAGES.GUARD)
         Assert.Equal({"frmGuard frmVisitor", "Visitor"}, {host.GetType().Name & " " & ed.GetType().Name, host.Text})

@@ -3,7 +3,7 @@ Imports System.Reflection
 Imports Ralvaria.Authentication
 Imports WeifenLuo.WinFormsUI.Docking
 
-''' <summary>J2 and J4 to J8: service setup, the main window, its layout, logging out and errors.</summary>
+''' <summary>Service setup, the main window, its layout, logging out and errors.</summary>
 Public Class MainWindowTests
     Implements IDisposable
 
@@ -30,7 +30,7 @@ Public Class MainWindowTests
     End Function
 
     <Fact>
-    Public Sub J2_ServiceSetupFromTheMainWindowLogsOutAndSavesTheMachine()
+    Public Sub ServiceSetupFromTheMainWindowLogsOutAndSavesTheMachine()
         env.LogIn("admin", "Secret1!")
         g_frmMDIHost.ServiceSetupToolStripMenuItem.PerformClick()
         Assert.Null(g_frmMDIHost)
@@ -55,7 +55,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub J4_EnterSubmitsAndEscapeCloses()
+    Public Sub EnterSubmitsAndEscapeCloses()
         Dim login = env.LogIn("admin", "Secret1!")
         Dim press = Sub(txt As TextBox, c As Char) GetType(TextBox).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(txt, {New KeyPressEventArgs(c)})
         Using frm As New frmResetPassword(g_cXPEAPIService, LoggedInUser.LoginID())
@@ -75,7 +75,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub J5_SwitchViewListsTheEnabledPagesAndOpensEachOnce()
+    Public Sub SwitchViewListsTheEnabledPagesAndOpensEachOnce()
         env.Sql("UPDATE logins SET enabled_pages = '8,0', startup_page = 0")
         env.LogIn("admin", "Secret1!")
         Assert.Equal({"Activity", "Enroll"}, MenuTexts())
@@ -90,7 +90,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub J6_TheLayoutComesBackAtTheNextSignInAndALockedOneCannotBeChanged()
+    Public Sub TheLayoutComesBackAtTheNextSignInAndALockedOneCannotBeChanged()
         env.LogIn("admin", "Secret1!")
         ClickMenu("Activity")
         ClickMenu("Visitor")
@@ -118,7 +118,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub J7_ClosingTheMainWindowAsksToExitThenToLogOut()
+    Public Sub ClosingTheMainWindowAsksToExitThenToLogOut()
         env.LogIn("admin", "Secret1!")
         Using answers As New ModalAnswerer(ModalAnswerer.Reply(DialogResult.No), ModalAnswerer.Reply(DialogResult.No))
             g_frmMDIHost.Close()
@@ -146,7 +146,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub J8_ErrorsShowInTheErrorBoxAndStatusReachesTheVisibleWindows()
+    Public Sub ErrorsShowInTheErrorBoxAndStatusReachesTheVisibleWindows()
         env.LogIn("admin", "Secret1!")
         DisplayError("Reader offline")
         Assert.True(g_frmMDIHost.pnlError.Visible)

@@ -1,6 +1,6 @@
 Imports System.IO
 
-''' <summary>J30: the modules' public calls, each on the cases its comment names.</summary>
+''' <summary>The modules' public calls, each on the cases its comment names.</summary>
 Public Class ModuleCallTests
     Implements IDisposable
 

@@ -11,7 +11,7 @@ Public Class ServiceEventTests
         env.Dispose()
     End Sub
 
-    ''' <summary>Signs in with the pages of this issue enabled, on the Activity page, with two users.</summary>
+    ''' <summary>Signs in with the pages these tests open enabled, on the Activity page, with two users.</summary>
     Private Sub LogIn()
         env.ReadyFirstLogin()
         env.Sql("UPDATE logins SET enabled_pages = '0,2,10,11', startup_page = 0")
@@ -36,7 +36,7 @@ Public Class ServiceEventTests
     End Function
 
     <Fact>
-    Public Sub J21_ActivityArrivesOnTheActivityPageWithinTheRecentTime()
+    Public Sub ActivityArrivesOnTheActivityPageWithinTheRecentTime()
         env.Sql("INSERT INTO activity (timestamp, user_id, reader_name, description) VALUES (datetime('now', '-3 days'), 2, 'Dock', 'Old')")
         LogIn()
         Dim frm = Page(Of frmActivity)(GUARD_PAGES.ACTIVITY)
@@ -52,7 +52,7 @@ Public Class ServiceEventTests
     End Sub
 
     <Fact>
-    Public Sub J22_EventsAndTheSelectedEventsActivityFollowTheService()
+    Public Sub EventsAndTheSelectedEventsActivityFollowTheService()
         LogIn()
         Dim frm = Page(Of frmEvents)(GUARD_PAGES.EVENTS)
         env.Sql("INSERT INTO events (name, timestamp) VALUES ('Fire drill', datetime('now'))")
@@ -71,7 +71,7 @@ Public Class ServiceEventTests
     End Sub
 
     <Fact>
-    Public Sub J23_QuestionnaireAnswersArriveOnTheQuestionnairePage()
+    Public Sub QuestionnaireAnswersArriveOnTheQuestionnairePage()
         LogIn()
         Dim frm = Page(Of frmQuestionnaire)(GUARD_PAGES.QUESTIONNAIRE)
         env.Sql("INSERT INTO questionnaire_answers (timestamp, user_id, reader_name, question, answer) VALUES (datetime('now'), 2, 'Handheld 1', 'Symptoms?', 'No')")
@@ -80,7 +80,7 @@ Public Class ServiceEventTests
     End Sub
 
     <Fact>
-    Public Sub J28_AddEditInfoFollowsTheUserAndOpensItsHistory()
+    Public Sub AddEditInfoFollowsTheUserAndOpensItsHistory()
         env.Sql("INSERT INTO activity (timestamp, user_id, reader_name, description) VALUES (datetime('now'), 1, 'Lobby', 'Jane in'), (datetime('now'), 2, 'Dock', 'Al in')")
         LogIn()
         Dim frm = Page(Of frmAddEditInfo)(GUARD_PAGES.ADDEDITINFO)
@@ -105,7 +105,7 @@ Public Class ServiceEventTests
     End Sub
 
     <Fact>
-    Public Sub J29_ASavedSettingAndAChangedUDFReachTheOpenPages()
+    Public Sub ASavedSettingAndAChangedUDFReachTheOpenPages()
         env.Sql("INSERT INTO udfs (name) VALUES ('Department')")
         env.Sql("INSERT INTO users_udfs (udf_id, user_id, value) VALUES (1, 1, 'Security')")
         LogIn()

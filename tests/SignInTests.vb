@@ -11,7 +11,7 @@ Public Class SignInTests
     End Sub
 
     <Fact>
-    Public Sub J1_TheStartOpensTheLoginWindow()
+    Public Sub TheStartOpensTheLoginWindow()
         Dim app As New XPressEntryClient.My.MyApplication
         app.GetType().GetMethod("OnCreateMainForm", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(app, Nothing)
         Dim mainForm = app.GetType().GetProperty("MainForm", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(app)
@@ -19,7 +19,7 @@ Public Class SignInTests
     End Sub
 
     <Fact>
-    Public Sub J3_LoggingInOpensTheMainWindowOnTheEnrollPage()
+    Public Sub LoggingInOpensTheMainWindowOnTheEnrollPage()
         env.ReadyFirstLogin()
         env.Sql("INSERT INTO users (first_name, last_name) VALUES ('Jane', 'Doe'), ('Al', 'Brown')")
         Dim frm = env.LogIn("admin", "Secret1!")
@@ -35,7 +35,7 @@ Public Class SignInTests
     End Sub
 
     <Fact>
-    Public Sub J3_AWrongPasswordIsRefusedAndTheLoginWindowStays()
+    Public Sub AWrongPasswordIsRefusedAndTheLoginWindowStays()
         env.ReadyFirstLogin()
         Using answers As New ModalAnswerer(ModalAnswerer.Reply(DialogResult.OK))
             Dim frm = env.LogIn("admin", "wrong")
@@ -46,7 +46,7 @@ Public Class SignInTests
     End Sub
 
     <Fact>
-    Public Sub J4_TheFirstLoginChoosesANewPasswordAndTheNextSignInTakesIt()
+    Public Sub TheFirstLoginChoosesANewPasswordAndTheNextSignInTakesIt()
         Dim choose = Sub(f As Form)
                          Dim reset = CType(f, frmResetPassword)
                          reset.txtNewPassword.Text = "Fresh1!"
@@ -66,7 +66,7 @@ Public Class SignInTests
     End Sub
 
     <Fact>
-    Public Sub J4_ThePasswordRulesRefuseEachBadPasswordWithItsMessage()
+    Public Sub ThePasswordRulesRefuseEachBadPasswordWithItsMessage()
         env.ReadyFirstLogin()
         Dim login As New frmLogin
         login.Show()
