@@ -245,7 +245,7 @@ Public Class frmHostUsers : Inherits WeifenLuo.WinFormsUI.Docking.DockContent
                     ' number too large for Integer throws and is shown in the message box.
                     LoadUserList()
                 Catch ex As Exception
-                    MsgBox(ex.Message.ToString)
+                    MsgBox(ex.Message)
                     Exit Sub
                 End Try
             End If
