@@ -6,7 +6,6 @@ Imports System.IO
 Imports System.Text
 Imports Newtonsoft.Json
 Imports System.Data
-Imports System.Security.Principal
 Imports System.Drawing.Imaging
 Imports System.Math
 Imports WeifenLuo.WinFormsUI.Docking
